@@ -1,4 +1,4 @@
-Imports VBE = Microsoft.Vbe.Interop
+Imports Microsoft.Vbe.Interop
 
 Public Class FrmEdit
     Dim m_EditFunName As String
@@ -15,8 +15,8 @@ Public Class FrmEdit
     End Property
     Dim m_helpGifPath As String    '片段的制作动画
 
-    Dim m_vbpro As VBE.VBProject = Nothing
-    Dim m_comp As VBE.VBComponent = Nothing
+    Dim m_vbpro As VBProject = Nothing
+    Dim m_comp As VBComponent = Nothing
 
     ''' <summary>
     ''' The temporary component is always removed from the active workbook's project on close,
@@ -25,7 +25,7 @@ Public Class FrmEdit
     ''' </summary>
     Private Sub FrmEdit_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         On Error Resume Next
-        Dim cps As VBE.VBComponents
+        Dim cps As VBComponents
         cps = m_vbpro.VBComponents
         cps.Remove(m_comp)
         xlApp.VBE.MainWindow.Visible = False
@@ -84,7 +84,7 @@ Public Class FrmEdit
             ' before the import only report the error.
             On Error GoTo L0
         Else        '添加
-            m_comp = m_vbpro.VBComponents.Add(VBE.vbext_ComponentType.vbext_ct_MSForm)
+            m_comp = m_vbpro.VBComponents.Add(vbext_ComponentType.vbext_ct_MSForm)
         End If
 
         ' The form is renamed inside the VBA editor. Polling once a second keeps Txt_name in step

@@ -21,7 +21,7 @@ Module HookKeyBoard
 
         tid = API.GetWindowThreadProcessId(pid, tid)
         If (hHookProc_KeyBoard = 0) Then
-            hHookProc_KeyBoard = HookScroll.SetWindowsHookEx(HookScroll.WH_KEYBOARD, delegateProc_KeyBoard, 0, tid)
+            hHookProc_KeyBoard = HookScroll.SetWindowsHookEx(HookScroll.HookType.WH_KEYBOARD, delegateProc_KeyBoard, 0, tid)
 
         End If
 
@@ -30,7 +30,7 @@ Module HookKeyBoard
         thProcess = Process.GetCurrentProcess
         thModule = thProcess.MainModule
 
-        hHookProc_KeyBoard_LL = HookScroll.SetWindowsHookEx(HookScroll.WH_KEYBOARD_LL, delegateProc_KeyBoard_LL, API.GetModuleHandle(thModule.ModuleName), 0)
+        hHookProc_KeyBoard_LL = HookScroll.SetWindowsHookEx(HookScroll.HookType.WH_KEYBOARD_LL, delegateProc_KeyBoard_LL, API.GetModuleHandle(thModule.ModuleName), 0)
 
         Return True
     End Function
@@ -91,7 +91,7 @@ Module HookKeyBoard
             rst = HookScroll.CallNextHookEx(hHookProc_KeyBoard, nCode, wParam, lParam)
             Return rst
         End If
-        If nCode = HookScroll.HC_ACTION Then
+        If nCode = HookScroll.HookCode.HC_ACTION Then
             If Not (g_EnableShortcutKey) Then
                 rst = 0
                 Return rst

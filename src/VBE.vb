@@ -29,8 +29,8 @@ Module VBE
     ''' <param name="CompsNameOrIndex">对应的VBComponents</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function ListProcedures(ByVal vbpro As Microsoft.Vbe.Interop.VBProject, ByVal CompsNameOrIndex) As String()
-        ListProcedures = Nothing
+    Public Function ListProcedures(ByVal vbpro As Microsoft.Vbe.Interop.VBProject, ByVal CompsNameOrIndex As Object) As String()
+        Dim procs() As String = Nothing
         ' CompsNameOrIndex is passed to VBComponents.Item, so either a component name or its index
         ' is accepted.
         With vbpro.VBComponents.Item(CompsNameOrIndex)
@@ -41,8 +41,8 @@ Module VBE
 
                 Do While procLine < .CountOfLines
                     procCount += 1
-                    ReDim Preserve ListProcedures(procCount)
-                    ListProcedures(procCount - 1) = tmpProcName
+                    ReDim Preserve procs(procCount)
+                    procs(procCount - 1) = tmpProcName
                     ' ProcCountLines covers the whole procedure, so adding it jumps straight to
                     ' the first line of the next procedure.
                     procLine = procLine + .ProcCountLines(tmpProcName, Nothing)
@@ -50,6 +50,7 @@ Module VBE
                 Loop
             End With
         End With
+        Return procs
     End Function
 
     ''' <summary>
@@ -59,7 +60,7 @@ Module VBE
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function ListProcedures(ByVal VBComp As Microsoft.Vbe.Interop.VBComponent) As String()
-        ListProcedures = Nothing
+        Dim procs() As String = Nothing
         With VBComp
             With .CodeModule
                 Dim procCount As Integer = 0
@@ -68,13 +69,14 @@ Module VBE
 
                 Do While procLine < .CountOfLines
                     procCount += 1
-                    ReDim Preserve ListProcedures(procCount)
-                    ListProcedures(procCount - 1) = tmpProcName
+                    ReDim Preserve procs(procCount)
+                    procs(procCount - 1) = tmpProcName
                     procLine = procLine + .ProcCountLines(tmpProcName, Nothing)
                     tmpProcName = .ProcOfLine(procLine, Nothing)
                 Loop
             End With
         End With
+        Return procs
     End Function
 
     Public Function isVBCompExistsFun(ByVal comp As Microsoft.Vbe.Interop.VBComponent, ByVal funName As String) As Boolean

@@ -61,7 +61,7 @@ Public Class VelnoMex_SoftReg
             If Not sr Is Nothing Then
                 def = sr.ReadToEnd().Trim()
                 If def.Length = 0 Then def = "方方格子"
-                Dim v As String = ModXmlOp.TransferToVaildRibbonString(def)
+                Dim v As String = Comm.TransferToVaildRibbonString(def)
                 Return v
             Else
                 Return def

@@ -1,5 +1,24 @@
 Namespace ServiceReference1
     
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")>  _
+    <System.ServiceModel.MessageContractAttribute(WrapperName:="GetFunFile", WrapperNamespace:="http://velnomex.org/", IsWrapped:=true),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
+    Public Class GetFunFileRequest
+        
+        <System.ServiceModel.MessageBodyMemberAttribute(Namespace:="http://velnomex.org/", Order:=0)>  _
+        Public id As String
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
+        Public Sub New(ByVal id As String)
+            MyBase.New
+            Me.id = id
+        End Sub
+    End Class
+    
     ''' <summary>
     ''' This is the wrapped reply to GetFunFile. WrapperName and the namespace must match the
     ''' service's schema, or the result deserializes as empty.

@@ -1,0 +1,37 @@
+Imports Excel = Microsoft.Office.Interop.Excel
+
+''' <summary>
+''' The add-in's start: the host sets Application, raises Startup and Shutdown, and asks for the ribbon
+''' object and the automation object.
+''' </summary>
+Public Class ThisAddIn
+    Inherits Microsoft.Office.Tools.AddInBase
+
+    Private Sub ThisAddIn_Startup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Startup
+        GLB.xlApp = Me.Application
+        Backup_Init()
+        InitRegKey()
+        HL_init()
+        PT_init()
+        FocusSame_Init()
+        MouseRec_init()
+        AddHandler xlApp.SheetSelectionChange, AddressOf Application_SheetSelectionChange
+    End Sub
+
+    ''' <summary>Hands each selection change to the tracking tools.</summary>
+    Private Sub Application_SheetSelectionChange(ByVal Sh As Object, ByVal Target As Excel.Range)
+        HL_SelectionChange(Sh, Target)
+        PT_SelectionChange(Sh, Target)
+        FocusSame_SelectionChange(Sh, Target)
+        MouseRec_SelectionChange()
+    End Sub
+
+    Private Sub ThisAddIn_Shutdown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shutdown
+        RemoveHandler xlApp.SheetSelectionChange, AddressOf Application_SheetSelectionChange
+        StopRegKey()
+        HL_Stop()
+        PT_Stop()
+        FocusSame_Stop()
+    End Sub
+
+End Class

@@ -1,0 +1,17 @@
+#!/usr/bin/env bash
+# Builds the add-in, the Excel stand-in, the host and the tests, then runs the tests under Xvfb.
+set -euo pipefail
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all
+dotnet build stubs/ExcelHost -nologo -v q
+dotnet build tests/VelnoMex.Tests -nologo -v q
+runner=$(dotnet msbuild tests/VelnoMex.Tests -t:PrintRunner -nologo | tail -1 | xargs)
+log=$(mktemp)
+set +e
+xvfb-run -a -s "-screen 0 1600x1000x24" mono "$runner" tests/VelnoMex.Tests/bin/Debug/net48/VelnoMex.Tests.dll -noshadow -verbose "$@" 2>&1 | tee "$log"
+rc=${PIPESTATUS[0]}
+set -e
+# The plain closing line: N passed, N failed.
+sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/p' "$log" | tail -1 |
+  awk '{ printf "%d passed, %d failed, %d skipped\n", $1-$2-$3-$4, $2+$3, $4 }'
+exit $rc
