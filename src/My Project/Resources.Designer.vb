@@ -51,6 +51,15 @@ Namespace My.Resources
         End Property
 
         '''<summary>
+        '''  Looks up a localized string: the ribbon XML.
+        '''</summary>
+        Friend ReadOnly Property customUI() As String
+            Get
+                Return ResourceManager.GetString("customUI", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
         Friend ReadOnly Property add() As Global.System.Drawing.Bitmap
