@@ -624,7 +624,13 @@ err_:
     End Sub
     ' delete hide Row  删除隐藏行
     Sub btn_del_hideRow_act(control As IRibbonControl)
-
+        On Error GoTo err_
+        Dim bUndo As Boolean : bUndo = g_EnableUndo
+        If (bUndo) Then Backup_Sheet.Backup_File(xlApp.ActiveWorkbook)
+        usal.del_hideRow_act()
+        If (bUndo) Then Backup_Sheet.Backup_DoOK("删除隐藏行")
+        Exit Sub
+err_:
     End Sub
 
     Sub btn_del_comment_act(control As IRibbonControl)
@@ -632,7 +638,7 @@ err_:
         Dim bUndo As Boolean : bUndo = g_EnableUndo
         If (bUndo) Then Backup_Sheet.Backup_File(xlApp.ActiveWorkbook)
         usal.del_comment_act()
-        If (bUndo) Then Backup_Sheet.Backup_DoOK("删除空行")
+        If (bUndo) Then Backup_Sheet.Backup_DoOK("删除批注")
         Exit Sub
 err_:
     End Sub
@@ -642,7 +648,7 @@ err_:
         Dim bUndo As Boolean : bUndo = g_EnableUndo
         If (bUndo) Then Backup_Sheet.Backup_File(xlApp.ActiveWorkbook)
         usal.del_lnk_act()
-        If (bUndo) Then Backup_Sheet.Backup_DoOK("删除空行")
+        If (bUndo) Then Backup_Sheet.Backup_DoOK("删除超链接")
         Exit Sub
 err_:
     End Sub
@@ -653,7 +659,7 @@ err_:
         Dim bUndo As Boolean : bUndo = g_EnableUndo
         If (bUndo) Then Backup_Sheet.Backup_File(xlApp.ActiveWorkbook)
         usal.del_obj_act()
-        If (bUndo) Then Backup_Sheet.Backup_DoOK("删除空行")
+        If (bUndo) Then Backup_Sheet.Backup_DoOK("删除对象")
         Exit Sub
 err_:
     End Sub
@@ -663,7 +669,7 @@ err_:
         Dim bUndo As Boolean : bUndo = g_EnableUndo
         If (bUndo) Then Backup_Sheet.Backup_File(xlApp.ActiveWorkbook)
         usal.del_checkbox_act()
-        If (bUndo) Then Backup_Sheet.Backup_DoOK("删除空行")
+        If (bUndo) Then Backup_Sheet.Backup_DoOK("删除复选框")
         Exit Sub
 err_:
     End Sub
@@ -673,7 +679,7 @@ err_:
         Dim bUndo As Boolean : bUndo = g_EnableUndo
         If (bUndo) Then Backup_Sheet.Backup_File(xlApp.ActiveWorkbook)
         usal.del_radio_act()
-        If (bUndo) Then Backup_Sheet.Backup_DoOK("删除空行")
+        If (bUndo) Then Backup_Sheet.Backup_DoOK("删除单选框")
         Exit Sub
 err_:
     End Sub

@@ -110,9 +110,8 @@ Module usal
         ' pushes an exact half fen upward, since Math.Round by default rounds halves to the even
         ' neighbour.
         numXiaoShu = Math.Round(100 * Math.Abs(m) + 0.00001) - numZheng * 100
-        ' Last digit of the fen count: 5 gives (0.5 − 0) × 10 = 5, 35 gives 5 and 30 gives 0.
-        ' Floating error can leave a fraction, so it is compared with 1 and rounded before use.
-        Dim Fen As Double = (numXiaoShu / 10 - Int(numXiaoShu / 10)) * 10
+        ' Last digit of the fen count: 5 gives 5, 35 gives 5 and 30 gives 0.
+        Dim Fen As Double = numXiaoShu Mod 10
         s1 = IIf(numZheng < 1, "", GLB.xlApp.WorksheetFunction.Text(numZheng, "[DBNum2]") & "元")
         ' A 角 part is written only with ten fen or more. Otherwise 零 joins a 元 part to a following
         ' 分 part, as in 12.05, and below one yuan no 零 is written.
@@ -171,7 +170,7 @@ Module usal
             con = r1.Value
             If Not con Is Nothing Then
                 If IsNumeric(con) And con.ToString.Trim <> "" Then
-                    r1.Value = Math.Round(con, n)
+                    r1.Value = Math.Round(CDbl(con), n, MidpointRounding.AwayFromZero)
                     r1.NumberFormat = rs
                 End If
             End If
@@ -383,7 +382,7 @@ Module usal
 
             If CBool(r1.MergeCells) Then
 
-                If r1.MergeArea.Cells.Offset().address = r1.address Then
+                If r1.MergeArea.Cells(1, 1).address = r1.address Then
                     itmp = r1.Value
                     If itmp Is Nothing Then
                         itmp = ""
@@ -443,6 +442,12 @@ Module usal
         r_goal = r_goal.Cells(1, 1)
 
         v = r.Value
+        ' A one-cell source gives a scalar; it is taken as a 1×1 array.
+        If Not IsArray(v) Then
+            Dim t(1, 1) As Object
+            t(1, 1) = v
+            v = t
+        End If
         ir = r.Rows.Count
         ic = r.Columns.Count
 
@@ -556,6 +561,9 @@ Module usal
         ' − 1 rows below it.
         rr = rr.Cells(1)
         For i = 1 To gR.Rows.Count
+            ' AddComment fails on a cell that already has a comment; c is cleared so the previous
+            ' row's comment is not written over.
+            c = Nothing
             c = gR.Cells(i, 1).AddComment
             sv1 = rr.Offset(i - 1, 0).Value
             If sv1 Is Nothing Then sv1 = ""
@@ -586,7 +594,7 @@ Module usal
         Dim svc As String = ""
         For Each rCel As Excel.Range In gR.Cells
             If CBool(rCel.MergeCells) Then
-                If rCel.MergeArea.Cells.Offset().address = rCel.address Then
+                If rCel.MergeArea.Cells(1, 1).address = rCel.address Then
                     i = i + 1
                     rCel.Value = Num2Roman(i)
                 End If
@@ -659,7 +667,7 @@ Module usal
         Dim icou As Long = -1, sv1 As String
         For Each rCel As Excel.Range In gR
             If CBool(rCel.MergeCells) Then
-                If rCel.MergeArea.Cells.Offset().address = rCel.address Then
+                If rCel.MergeArea.Cells(1, 1).address = rCel.address Then
                     ' Starting from −1 the first cell gets A; after Z the letters wrap back to A.
                     icou = (icou + 1) Mod 26
                     rCel.Value = Convert.ToString(Chr(65 + icou)).ToUpper
@@ -690,7 +698,7 @@ Module usal
         i = 0
         For Each rCel As Excel.Range In gR
             If CBool(rCel.MergeCells) Then
-                If rCel.MergeArea.Cells.Offset().address = rCel.address Then
+                If rCel.MergeArea.Cells(1, 1).address = rCel.address Then
                     i = i + 1
                     rCel.Value = i.ToString
                 End If
@@ -846,6 +854,36 @@ Module usal
         End If
     End Sub
 
+    Sub del_hideRow_act()  '删隐藏行
+        Dim r As Excel.Range, r3 As Excel.Range, aR As Excel.Range
+
+        On Error Resume Next
+
+        r = GLB.xlApp.Selection
+        If IsNothing(r) Then Exit Sub
+
+        r3 = GLB.xlApp.Intersect(r.Worksheet.UsedRange, r.EntireRow)
+
+        aR = Nothing
+        For Each cR As Excel.Range In r3.Rows
+            If CBool(cR.EntireRow.Hidden) Then
+                If aR Is Nothing Then
+                    aR = cR
+                Else
+                    ' Gathered and deleted in one call, as for blank rows.
+                    aR = GLB.xlApp.Union(aR, cR)
+                End If
+            End If
+        Next
+        If IsNothing(aR) Then
+            Comm.MSGTT("选区内没有发现 隐藏行", MsgBoxStyle.OkOnly, "方方格子")
+            Exit Sub
+        End If
+        ' Hidden rows cannot be shown selected, so the user confirms without seeing them.
+        If Comm.MSGTT("危险操作，确定删除？", MsgBoxStyle.OkCancel, "注意!") = MsgBoxResult.Cancel Then Exit Sub
+        aR.EntireRow.Delete()
+    End Sub
+
     Sub del_comment_act()
         Dim r As Excel.Range, v As String
         On Error Resume Next
@@ -903,7 +941,7 @@ Module usal
         If Comm.MSGTT("危险操作，确定删除？", MsgBoxStyle.OkCancel, "注意!") = MsgBoxResult.Cancel Then Exit Sub
 
         For Each obj In sh.Shapes
-            If obj.FormControlType = Excel.XlFormControl.xlCheckBox Then
+            If obj.Type = MsoShapeType.msoFormControl AndAlso obj.FormControlType = Excel.XlFormControl.xlCheckBox Then
                 If GLB.xlApp.Intersect(obj.TopLeftCell, r) Is Nothing Then
                 Else
                     obj.Delete()
@@ -925,7 +963,7 @@ Module usal
         If Comm.MSGTT("危险操作，确定删除？", MsgBoxStyle.OkCancel, "注意!") = MsgBoxResult.Cancel Then Exit Sub
 
         For Each obj In sh.Shapes
-            If obj.FormControlType = Excel.XlFormControl.xlOptionButton Then
+            If obj.Type = MsoShapeType.msoFormControl AndAlso obj.FormControlType = Excel.XlFormControl.xlOptionButton Then
                 If GLB.xlApp.Intersect(obj.TopLeftCell, r) Is Nothing Then
                 Else
                     obj.Delete()
