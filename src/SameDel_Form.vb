@@ -251,7 +251,7 @@ Public Class SameDel_Form
                         ' An empty cell contributes this marker to the row key, so an empty cell
                         ' and a missing column do not both add nothing.
                         If buf Is Nothing Then buf = "#-*X7t#"
-                        str &= buf
+                        str &= buf & ChrW(1)
                     End If
                 Next
 
@@ -273,7 +273,7 @@ Public Class SameDel_Form
                     If lst.Contains(j) Then
                         buf = CStr(re(i, j))
                         If buf Is Nothing Then buf = "#-*X7t#"
-                        str &= buf
+                        str &= buf & ChrW(1)
                     End If
                 Next
 
@@ -294,7 +294,7 @@ Public Class SameDel_Form
                     If lst.Contains(j) Then
                         buf = CStr(re(i, j))
                         If buf Is Nothing Then buf = "#-*X7t#"
-                        str &= buf
+                        str &= buf & ChrW(1)
                     End If
                 Next
 
@@ -316,7 +316,7 @@ Public Class SameDel_Form
                     If lst.Contains(j) Then
                         buf = CStr(re(i, j))
                         If buf Is Nothing Then buf = "#-*X7t#"
-                        str &= buf
+                        str &= buf & ChrW(1)
                     End If
                 Next
 

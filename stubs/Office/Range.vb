@@ -582,7 +582,8 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Function Delete(Optional Shift As Object = Nothing) As Object
             Sheet.CheckEditable()
-            If IsRowsShape Then
+            ' A row of a smaller range (Rows(k) of A1:C5) is only its own cells: they shift up within those columns.
+            If IsRowsShape AndAlso A.All(Function(x) x.C1 = 1 AndAlso x.C2 = Worksheet.MaxCols) Then
                 For Each ar In A.OrderByDescending(Function(x) x.R1)
                     Sheet.ShiftCells(ar.R2 + 1, 1, Worksheet.MaxCols, -ar.Rows, True)
                 Next
