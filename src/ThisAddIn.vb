@@ -15,6 +15,7 @@ Public Class ThisAddIn
         PT_init()
         FocusSame_Init()
         MouseRec_init()
+        EasyInput_Init()
         AddHandler xlApp.SheetSelectionChange, AddressOf Application_SheetSelectionChange
     End Sub
 
@@ -24,6 +25,7 @@ Public Class ThisAddIn
         PT_SelectionChange(Sh, Target)
         FocusSame_SelectionChange(Sh, Target)
         MouseRec_SelectionChange()
+        EasyInput_SelectionChange(Sh, Target)
     End Sub
 
     Private Sub ThisAddIn_Shutdown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shutdown
