@@ -216,10 +216,7 @@ Row_err:
 
 
         Lbl_Name.Text = m_curItem.m_name
-        cmb_btnSize.SelectedIndex = 0  '按钮大小
-        If m_curItem.m_btnSize = "large" Then
-            cmb_btnSize.SelectedIndex = 1  '按钮大小
-        End If
+        cmb_btnSize.SelectedIndex = If(m_curItem.m_btnSize = "large", 1, 0)  '按钮大小
         '按钮排序
         If Not (m_curItem.m_orderNo > 0 And m_curItem.m_orderNo < 65500) Then
             btn_display.BackgroundImage = My.Resources.display
@@ -265,6 +262,7 @@ brd:
     End Sub
     '上移项
     Private Sub btn_up_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_up.Click
+        If m_curItem Is Nothing Then Exit Sub
         Dictionary_FavItem_SetOrderNo(g_FavDic, m_curItem.m_name, m_curItem.m_orderNo, m_curItem.m_orderNo - 1)
         ' Re-read the entry after the order change so m_curItem matches the dictionary.
         m_curItem = g_FavDic(m_curItem.m_name)
@@ -286,12 +284,14 @@ brd:
     End Sub
     '下移项
     Private Sub btn_down_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_down.Click
+        If m_curItem Is Nothing Then Exit Sub
         Dictionary_FavItem_SetOrderNo(g_FavDic, m_curItem.m_name, m_curItem.m_orderNo, m_curItem.m_orderNo + 1)
         m_curItem = g_FavDic(m_curItem.m_name)
         RefreshLv_Item(m_curItem.m_name)
     End Sub
 
     Private Sub cmb_btnSize_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmb_btnSize.SelectedIndexChanged
+        If m_curItem Is Nothing Then Exit Sub
         m_curItem = g_FavDic(m_curItem.m_name)
         If cmb_btnSize.SelectedIndex = 1 Then
             m_curItem.m_btnSize = "large"
@@ -302,6 +302,7 @@ brd:
     End Sub
 
     Private Sub Lv_Icons_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Lv_Icons.Click
+        If m_curItem Is Nothing Then Exit Sub
         ' Stores the image key, not the text, so the "NoIcon" item yields an empty name.
         Dim curlcSel As String = Lv_Icons.SelectedItems(0).ImageKey
         m_curItem.m_mso = curlcSel
