@@ -3,6 +3,7 @@
 ''' </summary>
 Module GLB
     Public xlApp As Microsoft.Office.Interop.Excel.Application
+    Public Dlg_MacroBox As MacroBox
 
     ''' <summary>
     ''' The folder of VelnoMex.dll, without a trailing separator. Tools\, Help\, Config\ and Backup\ sit

@@ -15,6 +15,7 @@ Public Class ThisAddIn
         PT_init()
         FocusSame_Init()
         MouseRec_init()
+        AddRightBar()
         AddHandler xlApp.SheetSelectionChange, AddressOf Application_SheetSelectionChange
     End Sub
 
@@ -32,6 +33,7 @@ Public Class ThisAddIn
         HL_Stop()
         PT_Stop()
         FocusSame_Stop()
+        ClearRightBar()
     End Sub
 
 End Class
