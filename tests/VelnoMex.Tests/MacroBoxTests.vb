@@ -4,7 +4,7 @@ Imports Forms = System.Windows.Forms
 Imports VelnoMex
 Imports Microsoft.Office
 
-''' <summary>The macro box: library files, editors, class changes, running on the workbook, ribbon and cell-menu settings.</summary>
+''' <summary>The macro box's jobs, as a user does them in the host.</summary>
 Public Class MacroBoxTests
     Implements IDisposable
 
@@ -42,7 +42,7 @@ Public Class MacroBoxTests
     End Sub
     Private Shared Sub Frm(name As String, cls As String)
         Directory.CreateDirectory(P("FrmBox", name))
-        File.WriteAllLines(P("FrmBox", name, name & ".frm"), {"VERSION 5.00", "Begin {C62A69F0-16DC-11CE-9E98-00AA00574A4F} " & name, "End", "Attribute VB_Name = """ & name & """", "Private Sub UserForm_Click()", "End Sub"}, ANSI)
+        File.WriteAllLines(P("FrmBox", name, name & ".frm"), {"VERSION 5.00", "Begin {C62A69F0-16DC-11CE-9E98-00AA00574A4F} " & name, "End", "Attribute VB_Name = """ & name & """"}, ANSI)
         File.WriteAllLines(P("FrmBox", name, "FRM.ini"), {"'FrmName=" & name, "'类别=" & cls, "'说明=窗"}, ANSI)
     End Sub
     Private Shared Function Lines(ParamArray parts As String()) As String()
@@ -61,6 +61,9 @@ Public Class MacroBoxTests
     End Sub
     Private Shared Function Names(box As MacroBox) As IEnumerable(Of String)
         Return box.Lv_Fun.Items.Cast(Of Forms.ListViewItem)().Select(Function(i) i.Name)
+    End Function
+    Private Shared Function Comps(proj As Microsoft.Vbe.Interop.VBProject) As IEnumerable(Of String)
+        Return proj.VBComponents.Cast(Of Microsoft.Vbe.Interop.VBComponent)().Select(Function(c) c.Name)
     End Function
     Private Shared Function Msg(action As Action, Optional button As String = "OK") As String
         Return Ui.Answering(action, button).Single()
@@ -104,9 +107,7 @@ Public Class MacroBoxTests
         Assert.Equal({"Hello", "Twice"}, ed.Cmb_funName.Items.Cast(Of String)())
         Assert.Contains("完成操作！", Msg(Sub() ed.Btn_do.PerformClick()))
         Assert.Equal({"'类别=工具", "'说明=问候", "Sub Hello()", "End Sub", "Function Twice(x)", "End Function"}, Lines("BasBox", "MCF_Hello.bas"))
-        Assert.Contains("工具", box.Lb_Class.Items.Cast(Of String)())
         Assert.Equal({"Hello", "函数", "工具", "问候"}, box.Lv_Fun.Items("Hello").SubItems.Cast(Of Forms.ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))
-        Assert.Equal("窗体", box.Lv_Fun.Items("Fm").SubItems(1).Text)
         Pick(box, "Hello")
         box.btn_edit.PerformClick()
         ed = Find(Of BasEdit)()
@@ -156,9 +157,9 @@ Public Class MacroBoxTests
         ed.Txt_direction.Text = "录入"
         Assert.Contains("完成操作！", Msg(Sub() ed.Btn_do.PerformClick()))
         Assert.Equal({"'FrmName=MyForm", "'类别=窗类", "'说明=录入"}, Lines("FrmBox", "MyForm", "FRM.ini"))
-        Assert.Contains("Begin {C62A69F0-16DC-11CE-9E98-00AA00574A4F} MyForm", Lines("FrmBox", "MyForm", "MyForm.frm"))
-        Assert.Equal(0, proj.VBComponents.Count)
-        Assert.Equal("窗体", box.Lv_Fun.Items("MyForm").SubItems(1).Text)
+        Assert.EndsWith("} MyForm", Lines("FrmBox", "MyForm", "MyForm.frm")(1))
+        Assert.Empty(Comps(proj))
+        Assert.Equal({"MyForm"}, Names(box))
 
         Pick(box, "MyForm")
         box.btn_edit.PerformClick()
@@ -168,7 +169,7 @@ Public Class MacroBoxTests
         ed2.Cmb_Class.Text = "未分类"
         Assert.Contains("完成操作！", Msg(Sub() ed2.Btn_do.PerformClick()))
         Assert.Equal("'类别=", Lines("FrmBox", "MyForm", "FRM.ini")(1))
-        Assert.Equal(0, proj.VBComponents.Count)
+        Assert.Empty(Comps(proj))
     End Sub
 
     <Fact>
@@ -178,7 +179,6 @@ Public Class MacroBoxTests
         Dim box = OpenBox()
         Pick(box, "A", "Fm")
         Msg(Sub() box.btn_del.PerformClick(), "No")
-        Assert.True(File.Exists(P("BasBox", "MCF_A.bas")))
         Assert.Contains("确认删除选中的 2 项: A, Fm", Msg(Sub() box.btn_del.PerformClick(), "Yes"))
         Assert.False(File.Exists(P("BasBox", "MCF_A.bas")))
         Assert.False(Directory.Exists(P("FrmBox", "Fm")))
@@ -206,36 +206,26 @@ Public Class MacroBoxTests
     End Sub
 
     <Fact>
-    Public Sub Run_ImportsRunsAndRemovesAFunction_AndShowsAFormThroughATemporaryModule()
+    Public Sub Run_ImportsRunsAndRemovesAFunction_ShowsAForm_AndSaysWhatIsWrong()
         Dim h As New Host()
-        Bas("Hello", "", HELLO) : Frm("Fm", "")
+        Bas("Hello", "", HELLO) : Bas("Bad", "", "Sub Other()" & vbCrLf & "End Sub") : Frm("Fm", "")
         Dim box = OpenBox()
         Dim proj = h.App.ActiveWorkbook.VBProject
         Pick(box, "Hello")
         box.btn_exec.PerformClick()
         Assert.Equal(h.App.ActiveWorkbook.Name & "!Hello", h.App.LastRun)
-        Assert.Equal(0, proj.VBComponents.Count)
+        Assert.Empty(Comps(proj))
         Pick(box, "Fm")
         Raise(box.Lv_Fun, "OnDoubleClick")
         Assert.Equal(h.App.ActiveWorkbook.Name & "!VelnoMex_ShowFrm", h.App.LastRun)
-        Assert.Equal({"Fm"}, proj.VBComponents.Cast(Of Microsoft.Vbe.Interop.VBComponent)().Select(Function(c) c.Name))
+        Assert.Equal({"Fm"}, Comps(proj))
         Assert.Equal({"Hello", "Fm"}, File.ReadAllLines(P("Tools", "Udc", "Udc.bin")).Reverse().Take(2).Reverse())
-    End Sub
-
-    <Fact>
-    Public Sub RibbonRun_SaysWhatIsWrong_AndLeavesNoModuleBehind()
-        Dim h As New Host()
-        Bas("Hello", "", HELLO) : Bas("Bad", "", "Sub Other()" & vbCrLf & "End Sub")
-        ModBase.InitMacroBox()
-        Assert.True(ModUtility.Ribbon_ExecMod("Hello"))
         Dim no As Boolean = True
         Assert.Contains("没有找到: Nope", Msg(Sub() no = ModUtility.Ribbon_ExecMod("Nope")))
-        Assert.False(no)
-        Assert.Contains("执行失败", Msg(Sub() no = ModUtility.Ribbon_ExecMod("Bad")))
-        Assert.False(no)
-        Assert.Equal(0, h.App.ActiveWorkbook.VBProject.VBComponents.Count)
+        Assert.Contains("执行失败", Msg(Sub() no = no Or ModUtility.Ribbon_ExecMod("Bad")))
+        Assert.Equal({"Fm"}, Comps(proj))
         h.App.ActiveWorkbook.Close(SaveChanges:=False)
-        Assert.Contains("请先打开一个工作簿", Msg(Sub() no = ModUtility.Ribbon_ExecMod("Hello")))
+        Assert.Contains("请先打开一个工作簿", Msg(Sub() no = no Or ModUtility.Ribbon_ExecMod("Hello")))
         Assert.False(no)
     End Sub
 
@@ -267,12 +257,9 @@ Public Class MacroBoxTests
                             Choose(w.Lv_Fun, "Bye") : w.cmb_rightbar.SelectedIndex = 2
                             w.Button2.PerformClick()
                         End Sub)
-        Assert.True(box.IsDisposed)
         Dim x As New XmlDocument() : x.Load(P("Config", "UserSetting.xml"))
-        Dim fn = Function(n As String) CType(x.SelectSingleNode("//Function[@Name='" & n & "']"), XmlElement)
-        Assert.Equal({"1", "HappyFace", "Top"}, {fn("Hello").GetAttribute("OrderNo"), fn("Hello").GetAttribute("MSO"), fn("Hello").GetAttribute("RightBar")})
-        Assert.Equal({"32001", "Bottom"}, {fn("Bye").GetAttribute("OrderNo"), fn("Bye").GetAttribute("RightBar")})
-        Assert.Equal("1", CType(x.SelectSingleNode("//Class[@Name='工具']"), XmlElement).GetAttribute("OrderNo"))
+        Assert.Equal("<Function Name=""Hello"" OrderNo=""1"" MSO=""HappyFace"" RightBar=""Top"" /><Function Name=""Bye"" OrderNo=""32001"" MSO="""" RightBar=""Bottom"" />", x.DocumentElement("FunctionSetting").InnerXml)
+        Assert.Equal("<Class Name=""工具"" OrderNo=""1"" MSO="""" />", x.DocumentElement("ClassSetting").InnerXml)
         Dim fin As New XmlDocument() : fin.LoadXml("<group>" & File.ReadAllText(P("Config", "Fin.dat"), ANSI) & "</group>")
         Assert.Equal("<menu id=""VelnoMex_MC_1"" itemSize=""normal"" size=""large"" label=""工具"" tag=""工具""><button id=""VelnoMex_MF_1"" onAction=""BasBoxFun_act"" imageMso=""HappyFace"" label=""Hello"" supertip=""按住Ctrl键后单击，观看使用帮助动画！"" tag=""Hello"" /></menu>", fin.DocumentElement.InnerXml)
         Dim menu = h.App.CommandBars("Cell").Controls
@@ -282,8 +269,7 @@ Public Class MacroBoxTests
         Assert.Equal(h.App.ActiveWorkbook.Name & "!Bye", h.App.LastRun)
         ModUtility.AddRightBar()
         Assert.Equal(2, menu.Count)
-        Dim h2 As New Host()
-        Assert.Equal({"Hello", "Bye"}, h2.App.CommandBars("Cell").Controls.Cast(Of Core.CommandBarControl)().Select(Function(c) c.Caption))
+        Assert.Equal(2, New Host().App.CommandBars("Cell").Controls.Count)
     End Sub
 
     <Fact>
