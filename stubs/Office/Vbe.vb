@@ -130,7 +130,7 @@ Namespace Microsoft.Vbe.Interop
                 Return m_name
             End Get
             Set(v As String)
-                If Not Regex.IsMatch(If(v, ""), "^[A-Za-z][A-Za-z0-9_]{0,30}$") OrElse m_p.Components.Any(Function(x) x IsNot Me AndAlso String.Equals(x.Name, v, StringComparison.OrdinalIgnoreCase)) Then
+                If Not Regex.IsMatch(If(v, ""), "^[A-Za-z\p{IsCJKUnifiedIdeographs}][A-Za-z0-9_\p{IsCJKUnifiedIdeographs}]{0,30}$") OrElse m_p.Components.Any(Function(x) x IsNot Me AndAlso String.Equals(x.Name, v, StringComparison.OrdinalIgnoreCase)) Then
                     Throw New COMException("Name conflicts with existing module, project, or object library")
                 End If
                 m_name = v
@@ -187,7 +187,7 @@ Namespace Microsoft.Vbe.Interop
                 Return Text.Count
             End Get
         End Property
-        Private Shared ReadOnly ProcRx As New Regex("^\s*(?:(?:Public|Private|Friend|Static)\s+)*(Sub|Function|Property\s+(?:Get|Let|Set))\s+([A-Za-z_][A-Za-z0-9_]*)", RegexOptions.IgnoreCase)
+        Private Shared ReadOnly ProcRx As New Regex("^\s*(?:(?:Public|Private|Friend|Static)\s+)*(Sub|Function|Property\s+(?:Get|Let|Set))\s+([A-Za-z_\p{IsCJKUnifiedIdeographs}][A-Za-z0-9_\p{IsCJKUnifiedIdeographs}]*)", RegexOptions.IgnoreCase)
         Private Shared ReadOnly EndRx As New Regex("^\s*End\s+(Sub|Function|Property)\b", RegexOptions.IgnoreCase)
         ''' <summary>Lines before the first procedure.</summary>
         Public ReadOnly Property CountOfDeclarationLines As Integer

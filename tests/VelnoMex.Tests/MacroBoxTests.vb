@@ -208,7 +208,7 @@ Public Class MacroBoxTests
     <Fact>
     Public Sub Run_ImportsRunsAndRemovesAFunction_ShowsAForm_AndSaysWhatIsWrong()
         Dim h As New Host()
-        Bas("Hello", "", HELLO) : Bas("Bad", "", "Sub Other()" & vbCrLf & "End Sub") : Frm("Fm", "")
+        Bas("Hello", "", HELLO) : Bas("Bad", "", "Sub Other()" & vbCrLf & "End Sub") : Bas("问好", "", "Sub 问好()") : Frm("Fm", "")
         Dim box = OpenBox()
         Dim proj = h.App.ActiveWorkbook.VBProject
         Pick(box, "Hello")
@@ -221,6 +221,8 @@ Public Class MacroBoxTests
         Assert.Equal({"Fm"}, Comps(proj))
         Assert.Equal({"Hello", "Fm"}, File.ReadAllLines(P("Tools", "Udc", "Udc.bin")).Reverse().Take(2).Reverse())
         Dim no As Boolean = True
+        Assert.Empty(Ui.Answering(Sub() no = ModUtility.Ribbon_ExecMod("问好")))
+        Assert.True(no)
         Assert.Contains("没有找到: Nope", Msg(Sub() no = ModUtility.Ribbon_ExecMod("Nope")))
         Assert.Contains("执行失败", Msg(Sub() no = no Or ModUtility.Ribbon_ExecMod("Bad")))
         Assert.Equal({"Fm"}, Comps(proj))
