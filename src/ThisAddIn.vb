@@ -16,6 +16,7 @@ Public Class ThisAddIn
         FocusSame_Init()
         MouseRec_init()
         EasyInput_Init()
+        AddRightBar()
         AddHandler xlApp.SheetSelectionChange, AddressOf Application_SheetSelectionChange
     End Sub
 
@@ -34,6 +35,7 @@ Public Class ThisAddIn
         HL_Stop()
         PT_Stop()
         FocusSame_Stop()
+        ClearRightBar()
     End Sub
 
 End Class
