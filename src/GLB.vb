@@ -4,6 +4,7 @@
 Module GLB
     Public xlApp As Microsoft.Office.Interop.Excel.Application
     Public Dlg_MacroBox As MacroBox
+    Public Dlg_Favorite As Favorite
 
     ''' <summary>
     ''' The folder of VelnoMex.dll, without a trailing separator. Tools\, Help\, Config\ and Backup\ sit
