@@ -211,11 +211,18 @@ L0:
             Exit Function
         End If
 
-        ' The cross is every selected row plus every selected column, clipped to the visible range
-        ' and to FArea's result. Example: C5 selected with A1:J20 visible gives A5:J5 plus C1:C20,
-        ' 29 cells.
-        rSingle = GLB.xlApp.Union(rSel.EntireRow, rSel.EntireColumn)
+        ' The cross is every selected row plus every selected column (only those the settings
+        ' switch on), clipped to the visible range and to FArea's result. Example: C5 selected with
+        ' A1:J20 visible gives A5:J5 plus C1:C20, 29 cells.
+        If m_HL_Row And m_HL_Col Then
+            rSingle = GLB.xlApp.Union(rSel.EntireRow, rSel.EntireColumn)
+        ElseIf m_HL_Row Then
+            rSingle = rSel.EntireRow
+        Else
+            rSingle = rSel.EntireColumn
+        End If
         rTarget = GLB.xlApp.Intersect(rView, rSingle)
+        If rTarget Is Nothing Then Exit Function
         rfUse = FArea(GLB.xlApp.ActiveWindow.ActiveSheet, rSel)
 
         rTarget = GLB.xlApp.Intersect(rTarget, rfUse)

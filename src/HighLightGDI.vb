@@ -126,7 +126,7 @@ Module HighLightGDI
             HLRect_Col.left = base_rect.left + ptScr.left - 1
             HLRect_Col.top = base_rect.top - 1
             HLRect_Col.right = base_rect.left + ptScr.left + ptCellWidth
-            HLRect_Col.bottom = base_rect.bottom - 16
+            HLRect_Col.bottom = base_rect.bottom - Hscroll_height
             GDI_DrawRect(hWndWin, HLRect_Col)
         End If
 

@@ -61,9 +61,10 @@ L0:
     End Sub
 
     Private Sub HightLightDlg_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' If reading fails, the controls show whatever the m_HL fields already hold.
+        ' If reading fails, the controls show whatever the m_HL fields already hold. While the
+        ' spotlight runs they hold the running settings, which HL_Stop still needs.
         On Error Resume Next
-        HL_ReadSettings()
+        If Not HL_IsEnabled() Then HL_ReadSettings()
 
         Text1.BackColor = m_HL_Color
         If m_HL_Row = True Then

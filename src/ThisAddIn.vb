@@ -18,8 +18,12 @@ Public Class ThisAddIn
         AddHandler xlApp.SheetSelectionChange, AddressOf Application_SheetSelectionChange
     End Sub
 
-    ''' <summary>Hands each selection change to the tracking tools.</summary>
+    ''' <summary>Hands each selection change to the tracking tools. The two painting tools first put
+    ''' back their fills in the reverse order of painting, so neither saves the other's paint as a
+    ''' cell's own colour.</summary>
     Private Sub Application_SheetSelectionChange(ByVal Sh As Object, ByVal Target As Excel.Range)
+        FocusSame_Clear()
+        HL_Clear()
         HL_SelectionChange(Sh, Target)
         PT_SelectionChange(Sh, Target)
         FocusSame_SelectionChange(Sh, Target)
