@@ -8,7 +8,7 @@ Public Class SheetAndTrackingTests
 
     Const NoFill = 16777215.0, Orange = 33023.0, Blue = 16711680.0, Red = 255.0
     Private ReadOnly m_ini As String = Path.Combine(GLB.AppPath, "Config", "VelnoMexSetting.ini")
-    Private ReadOnly m_old As Byte()
+    Private ReadOnly m_old As Byte(), m_hadDir As Boolean = Directory.Exists(Path.GetDirectoryName(m_ini))
 
     Public Sub New()
         If File.Exists(m_ini) Then m_old = File.ReadAllBytes(m_ini) : File.Delete(m_ini)
@@ -17,6 +17,7 @@ Public Class SheetAndTrackingTests
     Public Sub Dispose() Implements IDisposable.Dispose
         SetHL_Face(False) : PT_Face(False) : FocusSame_Face(False) : MouseRec_Face(False)
         If m_old IsNot Nothing Then File.WriteAllBytes(m_ini, m_old) Else If File.Exists(m_ini) Then File.Delete(m_ini)
+        If Not m_hadDir AndAlso Directory.Exists(Path.GetDirectoryName(m_ini)) Then Directory.Delete(Path.GetDirectoryName(m_ini))
     End Sub
 
     Private Shared Function Book(ParamArray names As String()) As Host
