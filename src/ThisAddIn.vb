@@ -1,4 +1,5 @@
 Imports Excel = Microsoft.Office.Interop.Excel
+Imports Microsoft.Office.Core
 
 ''' <summary>
 ''' The add-in's start: the host sets Application, raises Startup and Shutdown, and asks for the ribbon
@@ -41,5 +42,9 @@ Public Class ThisAddIn
         FocusSame_Stop()
         ClearRightBar()
     End Sub
+
+    Protected Overrides Function CreateRibbonExtensibilityObject() As IRibbonExtensibility
+        Return New UserUI
+    End Function
 
 End Class
