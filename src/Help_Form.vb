@@ -38,7 +38,7 @@ Public Class Help_Form
         End If
         ' The description must be 1 to 200 characters after trimming.
         If s_desc.Length = 0 Or s_desc.Length > 200 Then
-            Comm.MSGTT("标题长度：1-200个字符之间", MsgBoxStyle.OkOnly, "calvevo")
+            Comm.MSGTT("描述长度：1-200个字符之间", MsgBoxStyle.OkOnly, "calvevo")
             Exit Sub
         End If
 

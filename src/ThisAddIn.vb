@@ -26,6 +26,13 @@ Public Class ThisAddIn
         MouseRec_SelectionChange()
     End Sub
 
+    ''' <summary>The automation object VBA reaches as Application.COMAddIns("VelnoMex").Object.</summary>
+    Protected Overrides Function RequestComAddInAutomationService() As Object
+        If m_utilities Is Nothing Then m_utilities = New AddInUtilities()
+        Return m_utilities
+    End Function
+    Private m_utilities As AddInUtilities
+
     Private Sub ThisAddIn_Shutdown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shutdown
         RemoveHandler xlApp.SheetSelectionChange, AddressOf Application_SheetSelectionChange
         StopRegKey()

@@ -4,7 +4,15 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 dotnet build stubs/ExcelHost -nologo -v q
+dotnet build stubs/WebServices -nologo -v q
 dotnet build tests/VelnoMex.Tests -nologo -v q
+# The web services' stand-in (loopback only; forum.example and www.gridhelper.example map to 127.0.0.1 in /etc/hosts),
+# with a fresh data folder, for the length of the test run.
+export WEBSERVICES_DATA=$(mktemp -d)
+timeout 1800 mono out/WebServices.exe 80 "$WEBSERVICES_DATA" >"$WEBSERVICES_DATA.log" 2>&1 &
+server=$!
+trap 'kill $server 2>/dev/null; rm -rf "$WEBSERVICES_DATA" "$WEBSERVICES_DATA.log"' EXIT
+for _ in $(seq 50); do grep -q listening "$WEBSERVICES_DATA.log" && break; sleep 0.2; done
 runner=$(dotnet msbuild tests/VelnoMex.Tests -t:PrintRunner -nologo | tail -1 | xargs)
 log=$(mktemp)
 set +e

@@ -2,11 +2,21 @@
 Module Program
     <STAThread>
     Sub Main(args As String())
+        UseAddInConfig(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "VelnoMex.dll.config"))
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
         ' Whatever escapes an event handler is shown, not fatal, as Excel keeps running when an add-in fails.
         AddHandler Application.ThreadException, Sub(s, e) MessageBox.Show(e.Exception.ToString(), "ExcelHost", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
         Application.Run(New HostForm(args))
+    End Sub
+
+    ''' <summary>The add-in reads its own config file (VelnoMex.dll.config: where its web services are), as Office gives
+    ''' an add-in its .dll.config; set before anything reads the configuration.</summary>
+    Private Sub UseAddInConfig(file As String)
+        AppDomain.CurrentDomain.SetData("APP_CONFIG_FILE", file)
+        ' Mono reads the file named in the domain's own setup.
+        Dim setup = GetType(AppDomain).GetProperty("SetupInformationNoCopy", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If setup IsNot Nothing Then CType(setup.GetValue(AppDomain.CurrentDomain), AppDomainSetup).ConfigurationFile = file
     End Sub
 End Module

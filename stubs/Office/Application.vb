@@ -260,7 +260,9 @@ Namespace Microsoft.Office.Interop.Excel
             WorkbookFile.Load(wb, full)
             List.Add(wb)
             wb.Saved = True
-            wb.SheetList.First(Function(s) s.Visible = XlSheetVisibility.xlSheetVisible).Activate()
+            ' An add-in file (.xlam) opens hidden, as an add-in: the active workbook stays as it was.
+            wb.IsAddin = String.Equals(Path.GetExtension(full), ".xlam", StringComparison.OrdinalIgnoreCase)
+            If Not wb.IsAddin Then wb.SheetList.First(Function(s) s.Visible = XlSheetVisibility.xlSheetVisible).Activate()
             Return wb
         End Function
     End Class
