@@ -13,6 +13,7 @@ timeout 1800 mono out/WebServices.exe 80 "$WEBSERVICES_DATA" >"$WEBSERVICES_DATA
 server=$!
 trap 'kill $server 2>/dev/null; rm -rf "$WEBSERVICES_DATA" "$WEBSERVICES_DATA.log"' EXIT
 for _ in $(seq 50); do grep -q listening "$WEBSERVICES_DATA.log" && break; sleep 0.2; done
+grep -q listening "$WEBSERVICES_DATA.log" || { cat "$WEBSERVICES_DATA.log"; echo "The web services' stand-in did not start (port 80 taken, or not root?)"; exit 1; }
 runner=$(dotnet msbuild tests/VelnoMex.Tests -t:PrintRunner -nologo | tail -1 | xargs)
 log=$(mktemp)
 set +e

@@ -3,6 +3,9 @@ Module Program
     <STAThread>
     Sub Main(args As String())
         UseAddInConfig(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "VelnoMex.dll.config"))
+        ' Mono's SOAP client may finish a call through the calling thread's synchronization context, which a UI thread
+        ' waiting for that call never runs: the add-in's calls from its dialogs would hang until timeout. Excel's thread has none.
+        WindowsFormsSynchronizationContext.AutoInstall = False
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
         ' Whatever escapes an event handler is shown, not fatal, as Excel keeps running when an add-in fails.

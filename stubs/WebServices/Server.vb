@@ -34,46 +34,54 @@ Module Server
         Loop
     End Sub
 
-    ' ---------- HTTP: one request a connection, bounded in size and time ----------
+    ' ---------- HTTP/1.1: requests on a connection until the client closes it or stays idle; bounded in size ----------
     Private Sub Serve(client As TcpClient)
         Try
             Using client
-                client.ReceiveTimeout = 10000 : client.SendTimeout = 10000
+                ' Longer than a client keeps an idle connection (100 s), so a reused connection is never found closed.
+                client.ReceiveTimeout = 120000 : client.SendTimeout = 10000
                 Dim s = client.GetStream()
-                Dim head = ReadHead(s)
-                If head Is Nothing Then Return
-                Dim lines = head.Split({vbCrLf}, StringSplitOptions.None)
-                Dim first = lines(0).Split(" "c)
-                If first.Length < 2 Then Return
-                Dim headers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-                For Each l In lines.Skip(1)
-                    Dim i = l.IndexOf(":"c)
-                    If i > 0 Then headers(l.Substring(0, i).Trim()) = l.Substring(i + 1).Trim()
-                Next
-                Dim body As Byte() = {}
-                Dim len As Integer
-                If headers.ContainsKey("Content-Length") AndAlso Integer.TryParse(headers("Content-Length"), len) AndAlso len > 0 Then
-                    If len > MaxBody Then Reply(s, 413, "text/plain", Encoding.UTF8.GetBytes("Request too large")) : Return
-                    body = ReadExact(s, len)
-                    If body Is Nothing Then Return
-                End If
-                Dim host = If(headers.ContainsKey("Host"), headers("Host"), "127.0.0.1")
-                Try
-                    If first(0) = "POST" Then
-                        Reply(s, 200, "text/xml; charset=utf-8", Encoding.UTF8.GetBytes(Soap(body, host)))
-                    ElseIf first(0) = "GET" OrElse first(0) = "HEAD" Then
-                        Page(s, first(1), host)
-                    Else
-                        Reply(s, 405, "text/plain", Encoding.UTF8.GetBytes("Method not allowed"))
-                    End If
-                Catch ex As Exception
-                    Reply(s, 500, "text/xml; charset=utf-8", Encoding.UTF8.GetBytes(Fault(ex.Message)))
-                End Try
+                While ServeOne(s)
+                End While
+                client.Client.Shutdown(SocketShutdown.Both)
             End Using
         Catch ex As Exception
-            Console.WriteLine("WebServices: " & ex.Message)
         End Try
     End Sub
+
+    ''' <summary>Answers one request; False when the connection is to be closed.</summary>
+    Private Function ServeOne(s As Stream) As Boolean
+        Dim head = ReadHead(s)
+        If head Is Nothing Then Return False
+        Dim lines = head.Split({vbCrLf}, StringSplitOptions.None)
+        Dim first = lines(0).Split(" "c)
+        If first.Length < 2 Then Return False
+        Dim headers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        For Each l In lines.Skip(1)
+            Dim i = l.IndexOf(":"c)
+            If i > 0 Then headers(l.Substring(0, i).Trim()) = l.Substring(i + 1).Trim()
+        Next
+        Dim body As Byte() = {}
+        Dim len As Integer
+        If headers.ContainsKey("Content-Length") AndAlso Integer.TryParse(headers("Content-Length"), len) AndAlso len > 0 Then
+            If len > MaxBody Then Reply(s, 413, "text/plain", Encoding.UTF8.GetBytes("Request too large")) : Return False
+            body = ReadExact(s, len)
+            If body Is Nothing Then Return False
+        End If
+        Dim host = If(headers.ContainsKey("Host"), headers("Host"), "127.0.0.1")
+        Try
+            If first(0) = "POST" Then
+                Reply(s, 200, "text/xml; charset=utf-8", Encoding.UTF8.GetBytes(Soap(body, host)))
+            ElseIf first(0) = "GET" OrElse first(0) = "HEAD" Then
+                Page(s, first(1), host)
+            Else
+                Reply(s, 405, "text/plain", Encoding.UTF8.GetBytes("Method not allowed"))
+            End If
+        Catch ex As Exception
+            Reply(s, 500, "text/xml; charset=utf-8", Encoding.UTF8.GetBytes(Fault(ex.Message)))
+        End Try
+        Return Not (headers.ContainsKey("Connection") AndAlso headers("Connection").Equals("close", StringComparison.OrdinalIgnoreCase))
+    End Function
 
     Private Function ReadHead(s As Stream) As String
         Dim buf As New MemoryStream()
@@ -110,7 +118,7 @@ Module Server
     Private Sub Reply(s As Stream, status As Integer, type As String, data As Byte(), Optional extra As String = "")
         Dim reason = If(status = 200, "OK", If(status = 404, "Not Found", If(status = 500, "Internal Server Error", "Error")))
         WriteText(s, "HTTP/1.1 " & status & " " & reason & vbCrLf & "Content-Type: " & type & vbCrLf & "Content-Length: " & data.Length & vbCrLf &
-                     extra & "Connection: close" & vbCrLf & vbCrLf)
+                     extra & vbCrLf)
         s.Write(data, 0, data.Length)
         s.Flush()
     End Sub

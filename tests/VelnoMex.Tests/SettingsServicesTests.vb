@@ -5,8 +5,20 @@ Imports Forms = System.Windows.Forms
 ''' <summary>The settings centre, Excel's Undo of an add-in job, help requests and the version check
 ''' (the web services answered by stubs/WebServices, which tests/run.sh starts).</summary>
 Public Class SettingsServicesTests
+    Implements IDisposable
 
     Private Shared ReadOnly WebData As String = Environment.GetEnvironmentVariable("WEBSERVICES_DATA")
+
+    ''' <summary>As the host does (stubs/ExcelHost/Program.vb): no UI synchronization context, which Mono's SOAP client
+    ''' could wait on from the thread that shows the dialogs.</summary>
+    Public Sub New()
+        Forms.WindowsFormsSynchronizationContext.AutoInstall = False
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Forms.WindowsFormsSynchronizationContext.AutoInstall = True
+    End Sub
 
     <Fact>
     Public Sub AnUndoableJob_IsTakenBackByTheHostsUndo()
