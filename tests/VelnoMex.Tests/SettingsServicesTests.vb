@@ -99,6 +99,29 @@ Public Class SettingsServicesTests
     End Sub
 
     <Fact>
+    Public Sub ImportData_WritesTheRowsOfThePickedFile_FromTheActiveCell()
+        Dim csv = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".csv")
+        File.WriteAllLines(csv, {"名称,数量", """a,b"",3"})
+        Dim h As New Host({"x", "y"}, {"z", "w"})
+        h.Sel("B2")
+        ' The user types the file's name into the open dialog and presses its accept button.
+        Dim t As New Forms.Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f In Forms.Application.OpenForms.Cast(Of Forms.Form)().Where(Function(x) x.Modal).ToList()
+                                   t.Stop()
+                                   Ui.AllControls(f).OfType(Of Forms.ComboBox)().First(Function(c) c.DropDownStyle = Forms.ComboBoxStyle.DropDown).Text = csv
+                                   CType(f.AcceptButton, Forms.Button).PerformClick()
+                               Next
+                           End Sub
+        t.Start()
+        CallByName(h.App.COMAddIns("VelnoMex").Object, "ImportData", CallType.Method)
+        t.Dispose()
+        Assert.Equal({"x", "y", ""}, h.Texts("A1:C1")(0))
+        Assert.Equal({"z", "名称", "数量"}, h.Texts("A2:C2")(0))
+        Assert.Equal({"", "a,b", "3"}, h.Texts("A3:C3")(0))
+    End Sub
+
+    <Fact>
     Public Sub HelpRequest_IsPosted_ComesBackInTheList_AndItsPageServesTheCopy()
         ClearTopics()
         Dim h As New Host({"a", 1}, {"b", 2}, {"c", 3})
