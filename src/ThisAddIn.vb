@@ -18,6 +18,7 @@ Public Class ThisAddIn
         MouseRec_init()
         EasyInput_Init()
         AddRightBar()
+        UserData_Check()
         AddHandler xlApp.SheetSelectionChange, AddressOf Application_SheetSelectionChange
     End Sub
 

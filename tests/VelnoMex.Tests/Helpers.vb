@@ -19,6 +19,12 @@ Public Class Host
             Next
         Next
         AddIn.Application = App
+        ' The start uploads the usage log on its own thread: each test starts with an empty log, so it ends at once.
+        Try
+            IO.File.WriteAllText(IO.Path.Combine(VelnoMex.GLB.AppPath, "Tools", "Udc", "Udc.bin"), "")
+        Catch ex As IO.IOException
+            ' The last start's upload is emptying it right now.
+        End Try
         AddIn.OnStartup()
         App.COMAddIns.Register("VelnoMex", AddIn.GetAutomationObject())
     End Sub

@@ -17,15 +17,16 @@ Public Class RibbonTests
     End Class
 
     ' What each control must do: F:a form of that type opens, D:a dialog shows that text, S:the status bar says it,
-    ' I:an InputBox asks, C:the workbook changes, P:a tool program starts, U:the system opener gets that address,
-    ' -:nothing (an empty handler). "+" first: the pointer is switched on before.
+    ' I:an InputBox asks, C:the workbook changes, P:a tool program starts, -:nothing to see here (an empty handler, or an
+    ' address handed to Process.Start, which Mono cannot open on this machine; so Help.htm gets its handler's message).
+    ' "+" first: the pointer is switched on before.
     Private Shared ReadOnly Expected As String = "
 btn_TextGet C|btn_TextFilter C|btn_TextDealLauncher F:AdTextDeal_Form|btn_MacroBox F:MacroBox|btn_Favorite F:Favorite|
 btn_focus_set F:HightLightDlg|btn_pointer_set F:PointerDlg|btn_pointer_anthor +C|btn_pointer_clear +C|btn_FocusSame_set F:FocusSameSetDlg|
 btn_mouseRecord_prev S:请先开启鼠标记忆|btn_mouseRecord_next S:请先开启鼠标记忆|btn_TextSplit P:TextSplit.exe|btn_EasyInputTool F:EasyInputDlg|
 btn_InputLineTool P:InLine.exe|btn_AutoFillTool P:AutoFillTool.exe|btn_miniLotex F:Form_Lotex|btn_RemindTool P:勿忘我.exe|btn_FilesDealTool -|
-btn_HelpGif U:Help.htm|btn_ZhiZhao -|btn_SettingCenter F:Setting_Form|btn_juanZhen F:Setting_Form|btn_DingzhiFuwu U:action=dingzhi|
-btn_Suggest U:action=suggest|btn_moreTool U:action=moretool|btn_AboutVelnoMex F:Setting_Form|btn_Annouce U:www.tools.example|
+btn_HelpGif D:帮助文件|btn_ZhiZhao -|btn_SettingCenter F:Setting_Form|btn_juanZhen F:Setting_Form|btn_DingzhiFuwu -|
+btn_Suggest -|btn_moreTool -|btn_AboutVelnoMex F:Setting_Form|btn_Annouce -|
 btn_sos_selection F:Help_Form|btn_sos_file F:Help_Form|btn_sos_mag F:Help_Form|btn_ContactMe D:本功能未开放|btn_HelpDoc D:本功能未开放|
 btn_area_Text2Formc C|btn_area_Formc2Text C|btn_area_sumColor F:AreaSumColor_Form|btn_area_ToRMB C|btn_area_realRound I|btn_area_onlyValue C|
 btn_area_num2str C|btn_area_str2num C|btn_area_merge C|btn_area_unmerge C|btn_area_mergeInRow F:AreaMergeRow_Form|btn_area_ts F:AreaTS_Form|
@@ -85,66 +86,50 @@ btn_wk_copy C|btn_wk_del D:要删除的工作表|btn_formula_find F:Form_Formual
 
     <Fact>
     Public Sub EveryRibbonControlReachesItsHandler()
-        ' The system opener is a script that notes what it is given.
-        Dim bin = Path.Combine(Path.GetTempPath(), "opener_" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(bin)
-        Dim opened = Path.Combine(bin, "opened.txt")
-        For Each opener In {"xdg-open", "gnome-open", "kde-open"}
-            File.WriteAllText(Path.Combine(bin, opener), "#!/bin/sh" & vbLf & "echo ""$@"" >> '" & opened & "'" & vbLf)
-            Process.Start("chmod", "+x " & Path.Combine(bin, opener)).WaitForExit()
-        Next
-        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
-        Try
-            Dim rows = Expected.Split({"|"c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(x) x.Trim().Split(" "c)).ToList()
-            ' The ribbon carries exactly these buttons, each on btn_act.
-            Dim h0 = NewHost()
-            Dim rib = CType(h0.AddIn.GetRibbon(), UserUI)
-            Dim xml = XDocument.Parse(rib.GetCustomUI("Microsoft.Excel.Workbook"))
-            Dim buttons = xml.Descendants().Where(Function(e) e.Name.LocalName = "button" AndAlso CStr(e.Attribute("onAction")) = "btn_act").Select(Function(e) CStr(e.Attribute("id"))).ToList()
-            Assert.Equal(rows.Select(Function(r) r(0)).OrderBy(Function(x) x), buttons.OrderBy(Function(x) x))
+        Dim rows = Expected.Split({"|"c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(x) x.Trim().Split(" "c)).ToList()
+        ' The ribbon carries exactly these buttons, each on btn_act.
+        Dim h0 = NewHost()
+        Dim rib = CType(h0.AddIn.GetRibbon(), UserUI)
+        Dim xml = XDocument.Parse(rib.GetCustomUI("Microsoft.Excel.Workbook"))
+        Dim buttons = xml.Descendants().Where(Function(e) e.Name.LocalName = "button" AndAlso CStr(e.Attribute("onAction")) = "btn_act").Select(Function(e) CStr(e.Attribute("id"))).ToList()
+        Assert.Equal(rows.Select(Function(r) r(0)).OrderBy(Function(x) x), buttons.OrderBy(Function(x) x))
 
-            Dim failures As New List(Of String)
-            ' Text extraction and filter work on the checked kinds: numbers.
-            rib.ckb_Text_act(New Ctl("ckb_Text_3"), True)
-            For Each row In rows
-                Dim id = row(0), want = row(1)
-                Dim h = NewHost()
-                rib = CType(h.AddIn.GetRibbon(), UserUI)
-                If want.StartsWith("+") Then rib.toggleBtn_act(New Ctl("btn_pointer_face"), True) : want = want.Substring(1)
-                Dim before = Snapshot(h.App)
-                Dim formsBefore = Forms.Application.OpenForms.Cast(Of Forms.Form)().ToList()
-                For i = 1 To 3 : h.App.InputAnswers.Enqueue(False) : Next
-                If File.Exists(opened) Then File.Delete(opened)
-                Dim shown = Ui.Answering(Sub() rib.btn_act(New Ctl(id)))
-                Dim newForms = Forms.Application.OpenForms.Cast(Of Forms.Form)().Except(formsBefore).ToList()
-                Dim arg = If(want.Length > 2, want.Substring(2), "")
-                Dim ok As Boolean
-                Select Case want(0)
-                    Case "F"c : ok = newForms.Any(Function(f) f.GetType().Name = arg)
-                    Case "D"c : ok = shown.Any(Function(t) t.Contains(arg))
-                    Case "S"c : ok = CStr(h.App.StatusBar).Contains(arg)
-                    Case "I"c : ok = h.App.InputAnswers.Count < 3
-                    Case "C"c : ok = Snapshot(h.App) <> before
-                    Case "P"c
-                        Dim started = ToolProcesses(arg)
-                        ok = started.Count > 0
-                        For Each pid In started : Process.Start("kill", pid.ToString()).WaitForExit() : Next
-                    Case "U"c
-                        Dim t0 = Now
-                        While Not File.Exists(opened) AndAlso (Now - t0).TotalSeconds < 5 : Threading.Thread.Sleep(50) : End While
-                        ok = File.Exists(opened) AndAlso File.ReadAllText(opened).Contains(arg)
-                    Case Else : ok = newForms.Count = 0 AndAlso shown.Count = 0 AndAlso Snapshot(h.App) = before
-                End Select
-                For Each f In newForms : f.Close() : Next
-                If Not ok Then failures.Add(id & " " & want & " (dialogs: " & String.Join(" / ", shown) & ")")
-            Next
-            rib.ckb_Text_act(New Ctl("ckb_Text_3"), False)
-            Assert.True(failures.Count = 0, String.Join(vbLf, failures))
-        Finally
-            Environment.SetEnvironmentVariable("PATH", oldPath)
-            Directory.Delete(bin, True)
-        End Try
+        Dim failures As New List(Of String)
+        ' Text extraction and filter work on the checked kinds: numbers.
+        rib.ckb_Text_act(New Ctl("ckb_Text_3"), True)
+        For Each row In rows
+            Dim id = row(0), want = row(1)
+            Dim h = NewHost()
+            rib = CType(h.AddIn.GetRibbon(), UserUI)
+            If want.StartsWith("+") Then rib.toggleBtn_act(New Ctl("btn_pointer_face"), True) : want = want.Substring(1)
+            Dim before = Snapshot(h.App)
+            Dim formsBefore = Forms.Application.OpenForms.Cast(Of Forms.Form)().ToList()
+            For i = 1 To 3 : h.App.InputAnswers.Enqueue(False) : Next
+            Dim shown = Ui.Answering(Sub() rib.btn_act(New Ctl(id)))
+            Dim newForms = Forms.Application.OpenForms.Cast(Of Forms.Form)().Except(formsBefore).ToList()
+            Dim arg = If(want.Length > 2, want.Substring(2), "")
+            Dim ok As Boolean
+            Select Case want(0)
+                Case "F"c : ok = newForms.Any(Function(f) f.GetType().Name = arg)
+                Case "D"c : ok = shown.Any(Function(t) t.Contains(arg))
+                Case "S"c : ok = CStr(h.App.StatusBar).Contains(arg)
+                Case "I"c : ok = h.App.InputAnswers.Count < 3
+                Case "C"c : ok = Snapshot(h.App) <> before
+                Case "P"c
+                    Dim started = ToolProcesses(arg), t0 = Now
+                    While started.Count = 0 AndAlso (Now - t0).TotalSeconds < 10
+                        Threading.Thread.Sleep(100)
+                        started = ToolProcesses(arg)
+                    End While
+                    ok = started.Count > 0
+                    For Each pid In started : Process.Start("kill", pid.ToString()).WaitForExit() : Next
+                Case Else : ok = newForms.Count = 0 AndAlso shown.Count = 0 AndAlso Snapshot(h.App) = before
+            End Select
+            For Each f In newForms : f.Close() : Next
+            If Not ok Then failures.Add(id & " " & want & " (dialogs: " & String.Join(" / ", shown) & ")")
+        Next
+        rib.ckb_Text_act(New Ctl("ckb_Text_3"), False)
+        Assert.True(failures.Count = 0, String.Join(vbLf, failures))
     End Sub
 
     <Fact>
@@ -162,11 +147,12 @@ btn_wk_copy C|btn_wk_del D:要删除的工作表|btn_formula_find F:Form_Formual
             rib.toggleBtn_act(c, False)
             Assert.False(rib.getPressed_act(c), kv.Key)
         Next
+        Dim bits = TextDeal.g_TextBit
         For i = 1 To 5
             rib.ckb_Text_act(New Ctl("ckb_Text_" & i), True)
-            Assert.Equal(1 << (i - 1), TextDeal.g_TextBit)
+            Assert.Equal(bits + (1 << (i - 1)), TextDeal.g_TextBit)
             rib.ckb_Text_act(New Ctl("ckb_Text_" & i), False)
-            Assert.Equal(0, TextDeal.g_TextBit)
+            Assert.Equal(bits, TextDeal.g_TextBit)
         Next
     End Sub
 

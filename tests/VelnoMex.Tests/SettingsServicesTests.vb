@@ -172,6 +172,36 @@ Public Class SettingsServicesTests
         ClearTopics()
     End Sub
 
+    <Fact>
+    Public Sub UsageUpload_SendsAFunctionRunTwice_AndEmptiesTheLog()
+        Dim h As New Host()
+        Dim bas = Path.Combine(VelnoMex.GLB.AppPath, "BasBox", "MCF_UpTwice.bas")
+        Dim log = Path.Combine(VelnoMex.GLB.AppPath, "Tools", "Udc", "Udc.bin")
+        File.WriteAllText(bas, "'类别=工具" & vbCrLf & "'说明=两次" & vbCrLf & "Sub UpTwice()" & vbCrLf & "End Sub", Text.Encoding.Default)
+        Try
+            VelnoMex.ModBase.g_FunDic.Clear()
+            VelnoMex.ModBase.InitMacroBox()
+            Assert.True(VelnoMex.ModUtility.Ribbon_ExecMod("UpTwice"))
+            Assert.True(VelnoMex.ModUtility.Ribbon_ExecMod("UpTwice"))
+            Assert.Equal({"UpTwice", "UpTwice"}, File.ReadAllLines(log))
+            VelnoMex.UserData.UserData_Check()
+            Dim web As New WebClient With {.Encoding = Text.Encoding.Default}
+            Dim served As String = Nothing, t0 = Now
+            While served Is Nothing AndAlso (Now - t0).TotalSeconds < 20
+                Try
+                    served = web.DownloadString("http://www.gridhelper.example/FunFile.aspx?name=UpTwice")
+                Catch
+                    Threading.Thread.Sleep(200)
+                End Try
+            End While
+            Assert.Contains("Sub UpTwice()", served)
+            While New FileInfo(log).Length > 0 AndAlso (Now - t0).TotalSeconds < 20 : Threading.Thread.Sleep(100) : End While
+            Assert.Equal(0L, New FileInfo(log).Length)
+        Finally
+            File.Delete(bas)
+        End Try
+    End Sub
+
     Private Shared Sub ClearTopics()
         SaveSetting("VelnoMex", "SOS", "TS", "")
         SaveSetting("VelnoMex", "SOS", "id", "")
