@@ -11,7 +11,6 @@ Public Class ThisAddIn
     Private Sub ThisAddIn_Startup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Startup
         GLB.xlApp = Me.Application
         Backup_Init()
-        InitRegKey()
         HL_init()
         PT_init()
         FocusSame_Init()
@@ -20,6 +19,8 @@ Public Class ThisAddIn
         AddRightBar()
         UserData_Check()
         AddHandler xlApp.SheetSelectionChange, AddressOf Application_SheetSelectionChange
+        ' Last: the hot key needs Windows, and where it fails the rest has started.
+        InitRegKey()
     End Sub
 
     ''' <summary>Hands each selection change to the tracking tools. The two painting tools first put

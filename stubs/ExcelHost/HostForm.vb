@@ -151,8 +151,8 @@ Public Class HostForm
             If addinType Is Nothing Then Throw New InvalidOperationException("VelnoMex.dll 中没有 AddInBase 的子类")
             addin = CType(Activator.CreateInstance(addinType), Microsoft.Office.Tools.AddInBase)
             addin.Application = app
-            addin.OnStartup()
             app.COMAddIns.Register("VelnoMex", addin.GetAutomationObject())
+            addin.OnStartup()
         Catch ex As Exception
             ShowException("加载插件出错", ex)
         End Try
