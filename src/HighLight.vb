@@ -55,6 +55,8 @@ Module HighLight
         '在此不处理开关菜单，由Ribbon的State处理过来
 
         On Error Resume Next
+        ' Focus-same marks are put back first and painted again last, so the cross never keeps them as cell colours.
+        FocusSame_Clear()
         HL_ReadSettings()
         ' Yes switches to normal mode for this session only; the settings file keeps mode 1.
         If m_HL_DrawMode = 1 Then
@@ -72,6 +74,7 @@ Module HighLight
         Else
             GDI_Start()
         End If
+        FocusSame_SelectionChange(GLB.xlApp.ActiveSheet, GLB.xlApp.Selection)
     End Sub
 
     Public Sub HL_Stop()
@@ -80,12 +83,14 @@ Module HighLight
             m_bEnableHL = False
         End With
 
+        FocusSame_Clear()
         ' Stops with the mode chosen at start, so the matching undo runs.
         If m_HL_DrawMode = 0 Then
             Normal_Stop()
         Else
             GDI_Stop()
         End If
+        FocusSame_SelectionChange(GLB.xlApp.ActiveSheet, GLB.xlApp.Selection)
 
     End Sub
 

@@ -51,7 +51,7 @@ Public Class WsRename_Form
                 If j <> i And UCase(sOther) = UCase(newNames(i)) Then sErr = "与其他工作表重名"
             Next
             If sErr <> "" Then
-                Call Comm.MSGTT("第" & (i + 1) & "个工作表的新名称“" & newNames(i) & "”不能使用：" & sErr & vbCrLf & "没有修改任何工作表的名称。", MsgBoxStyle.OkOnly, "表格工具箱")
+                Call Comm.MSGTT("第" & (i + 1) & "个工作表的新名称" & ChrW(&H201C) & newNames(i) & ChrW(&H201D) & "不能使用：" & sErr & vbCrLf & "没有修改任何工作表的名称。", MsgBoxStyle.OkOnly, "表格工具箱")
                 Exit Sub
             End If
         Next

@@ -83,6 +83,7 @@ Public Class SheetAndTrackingTests
             f.Show()
             f.RadioButton2.Checked = True
             Dim shown = Ui.Answering(Sub() f.Button1.PerformClick())
+            Assert.Contains(ChrW(&H201C) & bad(0) & ChrW(&H201D) & "不能使用", shown.Single())
             Assert.Contains("没有修改任何工作表的名称", shown.Single())
             Assert.Equal("x,y,z", Names(h))
             f.Close()
@@ -216,15 +217,16 @@ Public Class SheetAndTrackingTests
     <Fact>
     Public Sub TwoPaintingTools_LeaveNoStrayFillsAfterAMoveOrAfterOff()
         Dim h As New Host({5, "x", 5}, {})
-        h.Sel("A1")
-        SetHL_Face(True)
-        FocusSame_Face(True)
-        h.Sel("B5")
-        Assert.Equal({NoFill, NoFill, Orange}, {Fill(h, "A1"), Fill(h, "C1"), Fill(h, "B1")})
-        h.Sel("C1")
-        FocusSame_Face(False)
-        SetHL_Face(False)
-        Assert.True({"A1", "B1", "C1", "A5", "B5", "C5"}.All(Function(a) Fill(h, a) = NoFill))
+        ' Either tool may be switched on or off while the other one paints.
+        For Each hlFirst In {True, False}
+            h.Sel("A1")
+            If hlFirst Then SetHL_Face(True) : FocusSame_Face(True) Else FocusSame_Face(True) : SetHL_Face(True)
+            h.Sel("B5")
+            Assert.Equal({NoFill, NoFill, Orange}, {Fill(h, "A1"), Fill(h, "C1"), Fill(h, "B1")})
+            h.Sel("C1")
+            If hlFirst Then FocusSame_Face(False) : SetHL_Face(False) Else SetHL_Face(False) : FocusSame_Face(False)
+            Assert.True({"A1", "B1", "C1", "A5", "B5", "C5"}.All(Function(a) Fill(h, a) = NoFill))
+        Next
     End Sub
 
     <Fact>
