@@ -17,7 +17,7 @@ grep -q listening "$WEBSERVICES_DATA.log" || { cat "$WEBSERVICES_DATA.log"; echo
 runner=$(dotnet msbuild tests/VelnoMex.Tests -t:PrintRunner -nologo | tail -1 | xargs)
 log=$(mktemp)
 set +e
-xvfb-run -a -s "-screen 0 1600x1000x24" mono "$runner" tests/VelnoMex.Tests/bin/Debug/net48/VelnoMex.Tests.dll -noshadow -verbose "$@" 2>&1 | tee "$log"
+timeout 1500 xvfb-run -a -s "-screen 0 1600x1000x24" mono "$runner" tests/VelnoMex.Tests/bin/Debug/net48/VelnoMex.Tests.dll -noshadow -verbose "$@" 2>&1 | tee "$log"
 rc=${PIPESTATUS[0]}
 set -e
 # The plain closing line: N passed, N failed.

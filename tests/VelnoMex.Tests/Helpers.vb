@@ -50,6 +50,7 @@ End Class
 
 ''' <summary>Answers dialogs and message boxes as a user would: by pressing their buttons.</summary>
 Public Module Ui
+    Private ReadOnly MonoLabels As New Dictionary(Of String, String) From {{"确定", "OK"}, {"取消", "Cancel"}, {"是", "Yes"}, {"否", "No"}}
     ''' <summary>Runs action; each modal dialog that opens meanwhile gets the next button of the list pressed.
     ''' Returns the texts the dialogs showed.</summary>
     Public Function Answering(action As Action, ParamArray buttons As String()) As List(Of String)
@@ -63,7 +64,10 @@ Public Module Ui
                                    seen.Add(f)
                                    shown.Add(DialogText(f))
                                    Dim want = If(queue.Count > 0, queue.Dequeue(), Nothing)
-                                   Dim b = AllControls(f).OfType(Of Forms.Button)().FirstOrDefault(Function(x) want IsNot Nothing AndAlso x.Text.Replace("&", "") = want)
+                                   ' Mono's message boxes label their buttons OK, Cancel, Yes, No.
+                                   Dim alias1 As String = Nothing
+                                   If want IsNot Nothing Then MonoLabels.TryGetValue(want, alias1)
+                                   Dim b = AllControls(f).OfType(Of Forms.Button)().FirstOrDefault(Function(x) want IsNot Nothing AndAlso (x.Text.Replace("&", "") = want OrElse (alias1 IsNot Nothing AndAlso x.Text.Replace("&", "") = alias1)))
                                    If b IsNot Nothing Then b.PerformClick() Else f.Close()
                                Next
                            End Sub
