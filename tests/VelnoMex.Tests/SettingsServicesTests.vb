@@ -104,7 +104,9 @@ Public Class SettingsServicesTests
         File.WriteAllLines(csv, {"名称,数量", """a,b"",3"})
         Dim h As New Host({"x", "y"}, {"z", "w"})
         h.Sel("B2")
-        ' The user types the file's name into the open dialog and presses its accept button.
+        ' The user types the file's name into the open dialog and presses its accept button. The dialog opens on the
+        ' Desktop folder, which a new machine may lack.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         Dim t As New Forms.Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                For Each f In Forms.Application.OpenForms.Cast(Of Forms.Form)().Where(Function(x) x.Modal).ToList()
