@@ -55,13 +55,13 @@ L0:     Lbl_stat.Text = "状态:加载出错!(错误号:" & Err.Number & "): " &
         For Each it As ListViewItem In Lv_Fun.SelectedItems
             lst.Add(it.Name)
         Next
-        If lst.Count = 0 Then MSGTT("请先选中一项!", MsgBoxStyle.OkOnly, "方方格子")
+        If lst.Count = 0 Then MSGTT("请先选中一项!", MsgBoxStyle.OkOnly, "表格工具箱")
         Return lst
     End Function
 
     Private Function OneSelected() As String
         If Lv_Fun.SelectedItems.Count <> 1 Then
-            MSGTT("请先选中一项!", MsgBoxStyle.OkOnly, "方方格子")
+            MSGTT("请先选中一项!", MsgBoxStyle.OkOnly, "表格工具箱")
             Return ""
         End If
         Return Lv_Fun.SelectedItems(0).Name
@@ -96,7 +96,7 @@ L0:     Lbl_stat.Text = "状态:加载出错!(错误号:" & Err.Number & "): " &
         On Error GoTo L0
         Dim names As List(Of String) = SelectedNames()
         If names.Count = 0 Then Exit Sub
-        If MSGTT("确认删除选中的 " & names.Count & " 项: " & String.Join(", ", names) & " ?", MsgBoxStyle.YesNo, "方方格子") <> MsgBoxResult.Yes Then Exit Sub
+        If MSGTT("确认删除选中的 " & names.Count & " 项: " & String.Join(", ", names) & " ?", MsgBoxStyle.YesNo, "表格工具箱") <> MsgBoxResult.Yes Then Exit Sub
         For Each name As String In names
             If g_FunDic(name).mType = ModItemType.FRM Then
                 DeleteFrm(name)
@@ -107,7 +107,7 @@ L0:     Lbl_stat.Text = "状态:加载出错!(错误号:" & Err.Number & "): " &
         ReadBasFrm_UserRibbonSetting()
         RefreshClass(CurrentClass())
         Exit Sub
-L0:     MSGTT("操作失败(错误号:" & Err.Number & "): " & Err.Description, MsgBoxStyle.OkOnly, "方方格子")
+L0:     MSGTT("操作失败(错误号:" & Err.Number & "): " & Err.Description, MsgBoxStyle.OkOnly, "表格工具箱")
     End Sub
 
     Private Sub btn_class_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_class.Click
@@ -126,7 +126,7 @@ L0:     MSGTT("操作失败(错误号:" & Err.Number & "): " & Err.Description, 
         ReadBasFrm_UserRibbonSetting()
         RefreshClass(dlg.m_selectedClassName)
         Exit Sub
-L0:     MSGTT("操作失败(错误号:" & Err.Number & "): " & Err.Description, MsgBoxStyle.OkOnly, "方方格子")
+L0:     MSGTT("操作失败(错误号:" & Err.Number & "): " & Err.Description, MsgBoxStyle.OkOnly, "表格工具箱")
     End Sub
 
     '///<summary>改写一项的类别行: .bas 的头两行，窗体的 FRM.ini</summary>
@@ -158,17 +158,9 @@ L0:     MSGTT("操作失败(错误号:" & Err.Number & "): " & Err.Description, 
     End Sub
 
     Private Sub btn_help_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_help.Click
-        On Error GoTo L0
         Dim name As String = OneSelected()
         If name = "" Then Exit Sub
-        Dim gifPath As String = C_GifPath(name)
-        If IO.File.Exists(gifPath) Then
-            Shell(AppPath & "\Tools\GIFPlayer\GIFPlayer.exe  " & """" & gifPath & """", AppWinStyle.NormalFocus)
-        Else
-            MSGTT("本函数还没有录制使用帮助动画！ 你可以在编辑窗口中设置它的动画。", MsgBoxStyle.OkOnly, "方方格子")
-        End If
-        Exit Sub
-L0:     MSGTT("对不起，帮助文件可能已经被破坏，请重新安装。", MsgBoxStyle.OkOnly, "方方格子")
+        ShowMCFGifHelp(name)
     End Sub
 
     Private Sub btn_setting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_setting.Click

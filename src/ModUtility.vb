@@ -179,7 +179,7 @@ Module ModUtility
     '///<summary>状态栏和消息框同时显示</summary>
     Public Sub ShowStateBoth(ByVal msg As String)
         ShowState(msg)
-        Comm.MSGTT(msg, MsgBoxStyle.OkOnly, "方方格子")
+        Comm.MSGTT(msg, MsgBoxStyle.OkOnly, "表格工具箱")
     End Sub
 
     '///<summary>在活动工作簿中运行宏收纳箱中的函数或窗体; 成功返回True</summary>
@@ -189,11 +189,11 @@ Module ModUtility
         Dim p As VBComponent = Nothing
         On Error GoTo L0
         If GLB.xlApp.ActiveWorkbook Is Nothing Then
-            Comm.MSGTT("请先打开一个工作簿！", MsgBoxStyle.OkOnly, "方方格子")
+            Comm.MSGTT("请先打开一个工作簿！", MsgBoxStyle.OkOnly, "表格工具箱")
             Return False
         End If
         If Not g_FunDic.ContainsKey(funName) Then
-            Comm.MSGTT("宏收纳箱中没有找到: " & funName, MsgBoxStyle.OkOnly, "方方格子")
+            Comm.MSGTT("宏收纳箱中没有找到: " & funName, MsgBoxStyle.OkOnly, "表格工具箱")
             Return False
         End If
         Dim item As ModItem = g_FunDic(funName)

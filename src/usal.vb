@@ -876,7 +876,7 @@ Module usal
             End If
         Next
         If IsNothing(aR) Then
-            Comm.MSGTT("选区内没有发现 隐藏行", MsgBoxStyle.OkOnly, "方方格子")
+            Comm.MSGTT("选区内没有发现 隐藏行", MsgBoxStyle.OkOnly, "表格工具箱")
             Exit Sub
         End If
         ' Hidden rows cannot be shown selected, so the user confirms without seeing them.
