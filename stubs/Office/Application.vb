@@ -31,8 +31,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property Calculation As XlCalculation = XlCalculation.xlCalculationAutomatic
         Public Property CutCopyMode As XlCutCopyMode
         Public Property WindowState As XlWindowState = XlWindowState.xlMaximized
-        Public Property Caption As String = "Microsoft Excel"
-        Public ReadOnly Property Name As String = "Microsoft Excel"
         Public ReadOnly Property Version As String = "16.0"
         Public Property Hwnd As Integer
         Private m_status As Object = False
@@ -45,8 +43,6 @@ Namespace Microsoft.Office.Interop.Excel
                 ChangeStamp += 1
             End Set
         End Property
-        Public Property Visible As Boolean = True
-        Public Property UserName As String = Environment.UserName
 
         Public ReadOnly Property ActiveWorkbook As Workbook
             Get
@@ -163,7 +159,8 @@ Namespace Microsoft.Office.Interop.Excel
             Dim t = If(Type Is Nothing, 2, CInt(Type))
             Do
                 Dim answer As Object
-                If InputAnswers.Count > 0 Then
+                Dim queued = InputAnswers.Count > 0
+                If queued Then
                     answer = InputAnswers.Dequeue()
                 Else
                     answer = PromptBox.Ask(Prompt, If(Title Is Nothing, "Input", CStr(Title)), If([Default] Is Nothing, If(t = 8 AndAlso Selection IsNot Nothing, CType(Selection, Range).Address, ""), CStr([Default])))
@@ -190,8 +187,9 @@ Namespace Microsoft.Office.Interop.Excel
                     End Select
                 Catch
                 End Try
-                ' Excel asks again when the answer does not fit the type.
-                If InputAnswers.Count = 0 AndAlso Not PromptBox.Interactive Then Return False
+                ' Excel asks again when the answer does not fit the type; a queued answer that does not fit ends
+                ' the asking once the queue is empty.
+                If queued AndAlso InputAnswers.Count = 0 Then Return False
             Loop
         End Function
 
@@ -209,9 +207,6 @@ Namespace Microsoft.Office.Interop.Excel
             Run(p)
         End Sub
 
-        Public Sub Quit()
-            For Each wb In Workbooks.List.ToList() : wb.Close(False) : Next
-        End Sub
     End Class
 
     Public Class Workbooks
@@ -493,11 +488,6 @@ Namespace Microsoft.Office.Interop.Excel
 
     ''' <summary>A plain prompt for InputBox when no answer is queued.</summary>
     Friend Class PromptBox
-        Public Shared ReadOnly Property Interactive As Boolean
-            Get
-                Return Environment.UserInteractive
-            End Get
-        End Property
         Public Shared Function Ask(prompt As String, title As String, def As String) As Object
             Using f As New System.Windows.Forms.Form With {.Text = title, .Width = 360, .Height = 160, .FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog,
                     .StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen, .MinimizeBox = False, .MaximizeBox = False, .TopMost = True}

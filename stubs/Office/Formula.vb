@@ -307,21 +307,6 @@ Namespace Microsoft.Office.Interop.Excel
             Return n
         End Function
 
-        Public Function Sum(Arg1 As Object, ParamArray more As Object()) As Double
-            Dim t = 0.0
-            For Each a In {Arg1}.Concat(more)
-                If TypeOf a Is Range Then
-                    Dim r = CType(a, Range)
-                    For Each pos In r.CellPositions()
-                        Dim v = r.Sheet.RawValue(pos(0), pos(1))
-                        If TypeOf v Is Double Then t += CDbl(v)
-                    Next
-                ElseIf a IsNot Nothing Then
-                    t += CDbl(a)
-                End If
-            Next
-            Return t
-        End Function
 
         Public Function Round(Arg1 As Double, Arg2 As Double) As Double
             Return Math.Round(Arg1, CInt(Arg2), MidpointRounding.AwayFromZero)

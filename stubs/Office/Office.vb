@@ -124,7 +124,6 @@ Namespace Microsoft.Office.Core
         Friend Sub New(owner As CommandBarControls)
             MyBase.New(owner)
         End Sub
-        Public Property FaceId As Integer
         Public Property Style As MsoButtonStyle
         Public Property Picture As stdole.IPictureDisp
         Public Overrides Sub Execute()

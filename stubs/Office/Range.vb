@@ -203,11 +203,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public ReadOnly Property AddressLocal(Optional RowAbsolute As Object = True, Optional ColumnAbsolute As Object = True) As String
-            Get
-                Return Address(RowAbsolute, ColumnAbsolute)
-            End Get
-        End Property
 
         ' ---------- values ----------
         Public Property Value(Optional RangeValueDataType As Object = Nothing) As Object
@@ -227,14 +222,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        Public Property Value2 As Object
-            Get
-                Return Value
-            End Get
-            Set(v As Object)
-                Value = v
-            End Set
-        End Property
 
         Public Property Formula As Object
             Get
@@ -253,14 +240,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        Public Property FormulaLocal As Object
-            Get
-                Return Formula
-            End Get
-            Set(v As Object)
-                Formula = v
-            End Set
-        End Property
 
         Public ReadOnly Property HasFormula As Object
             Get
@@ -427,28 +406,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public Property ColumnWidth As Object
-            Get
-                Return Sheet.ColWidth(First.C1) / 6.0
-            End Get
-            Set(v As Object)
-                For c = First.C1 To First.C2
-                    Sheet.ColWidths(c) = CDbl(v) * 6.0
-                Next
-                Sheet.Touch()
-            End Set
-        End Property
-        Public Property RowHeight As Object
-            Get
-                Return Sheet.RowHeight(First.R1)
-            End Get
-            Set(v As Object)
-                For r = First.R1 To First.R2
-                    Sheet.RowHeights(r) = CDbl(v)
-                Next
-                Sheet.Touch()
-            End Set
-        End Property
 
         Public Function AutoFit() As Object
             If IsColumnsShape Then
@@ -555,30 +512,8 @@ Namespace Microsoft.Office.Interop.Excel
             Return True
         End Function
 
-        Public Function ClearContents() As Object
-            For Each p In CellPositions().ToList()
-                Sheet.ClearContent(p(0), p(1))
-            Next
-            Sheet.Touch()
-            Return True
-        End Function
 
-        Public Function ClearFormats() As Object
-            For Each p In CellPositions().ToList()
-                Dim d = Sheet.Peek(p(0), p(1))
-                If d IsNot Nothing Then d.NumberFormat = Nothing : d.Color = -1
-            Next
-            Sheet.Touch()
-            Return True
-        End Function
 
-        Public Sub ClearComments()
-            For Each p In CellPositions().ToList()
-                Dim d = Sheet.Peek(p(0), p(1))
-                If d IsNot Nothing Then d.Comment = Nothing
-            Next
-            Sheet.Touch()
-        End Sub
 
         Public Function Delete(Optional Shift As Object = Nothing) As Object
             Sheet.CheckEditable()
@@ -842,7 +777,6 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Property TintAndShade As Object = 0
         Public Property PatternTintAndShade As Object = 0
-        Public Property PatternColorIndex As Object = XlColorIndex.xlColorIndexAutomatic
     End Class
 
     Public Class Comment
@@ -871,7 +805,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
         Public Property Visible As Boolean
-        Public Property Author As String = ""
         Public Sub Delete()
             m_cell.Sheet.Cell(m_cell.Row, m_cell.Column).Comment = Nothing
             m_cell.Sheet.Touch()
@@ -900,7 +833,6 @@ Namespace Microsoft.Office.Interop.Excel
                 Return m_i = XlErrorChecks.xlEvaluateToError AndAlso TypeOf m_r.Sheet.RawValue(m_r.Row, m_r.Column) Is ErrorValue
             End Get
         End Property
-        Public Property Ignore As Boolean
     End Class
 
 End Namespace

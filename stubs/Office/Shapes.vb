@@ -81,7 +81,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property Height As Double
         Public Property Visible As MsoTriState = MsoTriState.msoTrue
         Public Property OnAction As String = ""
-        Public Property AlternativeText As String = ""
         Public ReadOnly Property Line As LineFormat
         Public ReadOnly Property Parent As Worksheet
             Get
@@ -101,11 +100,6 @@ Namespace Microsoft.Office.Interop.Excel
                 Return Sheet.CellAtPoint(Left, Top)
             End Get
         End Property
-        Public ReadOnly Property BottomRightCell As Range
-            Get
-                Return Sheet.CellAtPoint(Left + Width, Top + Height)
-            End Get
-        End Property
         Public Sub Delete()
             Sheet.ShapeList.Remove(Me)
             Sheet.Touch()
@@ -119,10 +113,8 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property EndArrowheadStyle As MsoArrowheadStyle = MsoArrowheadStyle.msoArrowheadNone
         Public Property EndArrowheadLength As MsoArrowheadLength = MsoArrowheadLength.msoArrowheadLengthMedium
         Public Property EndArrowheadWidth As MsoArrowheadWidth = MsoArrowheadWidth.msoArrowheadWidthMedium
-        Public Property BeginArrowheadStyle As MsoArrowheadStyle = MsoArrowheadStyle.msoArrowheadNone
         Public Property Weight As Single = 0.75
         Public Property Transparency As Single
-        Public Property DashStyle As Integer = 1
         Public Property Visible As MsoTriState = MsoTriState.msoTrue
         Public ReadOnly Property ForeColor As New ColorFormat()
     End Class
@@ -185,11 +177,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public ReadOnly Property Name As String
             Get
                 Return m_shape.Name
-            End Get
-        End Property
-        Public ReadOnly Property ShapeRange As Shape
-            Get
-                Return m_shape
             End Get
         End Property
         Public Sub Delete()

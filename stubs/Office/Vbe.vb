@@ -12,11 +12,6 @@ Namespace Microsoft.Vbe.Interop
             m_app = app
         End Sub
         Public ReadOnly Property MainWindow As New Window()
-        Public ReadOnly Property ActiveVBProject As VBProject
-            Get
-                Return If(m_app.ActiveWorkbook Is Nothing, Nothing, m_app.ActiveWorkbook.VBProject)
-            End Get
-        End Property
     End Class
 
     Public Class Window
@@ -37,7 +32,6 @@ Namespace Microsoft.Vbe.Interop
                 Return Book.Application.VBE
             End Get
         End Property
-        Public ReadOnly Property Protection As Integer = 0
     End Class
 
     Public Class VBComponents
@@ -202,30 +196,11 @@ Namespace Microsoft.Vbe.Interop
                 Return Text.Count
             End Get
         End Property
-        Public ReadOnly Property Lines(StartLine As Integer, Count As Integer) As String
-            Get
-                Return String.Join(vbCrLf, Text.Skip(StartLine - 1).Take(Count))
-            End Get
-        End Property
         Public Sub InsertLines(Line As Integer, Code As String)
             Text.InsertRange(Math.Min(Text.Count, Math.Max(0, Line - 1)), Code.Replace(vbCrLf, vbLf).Split(ChrW(10)))
         End Sub
         Public Sub AddFromString(String_ As String)
             InsertLines(CountOfDeclarationLines + 1, String_)
-        End Sub
-        Public Sub AddFromFile(FileName As String)
-            InsertLines(Text.Count + 1, File.ReadAllText(FileName, Text_Encoding))
-        End Sub
-        Private Shared ReadOnly Property Text_Encoding As Text.Encoding
-            Get
-                Return System.Text.Encoding.Default
-            End Get
-        End Property
-        Public Sub DeleteLines(StartLine As Integer, Optional Count As Integer = 1)
-            Text.RemoveRange(StartLine - 1, Math.Min(Count, Text.Count - StartLine + 1))
-        End Sub
-        Public Sub ReplaceLine(Line As Integer, Code As String)
-            Text(Line - 1) = Code
         End Sub
 
         ''' <summary>Procedures as (name, kind, first line, last line); a procedure's lines include the comments just above it.</summary>
@@ -251,24 +226,10 @@ Namespace Microsoft.Vbe.Interop
             Next
             Return Nothing
         End Function
-        Public ReadOnly Property ProcStartLine(ProcName As String, ProcKind As vbext_ProcKind) As Integer
-            Get
-                Return FindProc(ProcName).Item3
-            End Get
-        End Property
         Public ReadOnly Property ProcCountLines(ProcName As String, ProcKind As vbext_ProcKind) As Integer
             Get
                 Dim p = FindProc(ProcName)
                 Return p.Item4 - p.Item3 + 1
-            End Get
-        End Property
-        Public ReadOnly Property ProcBodyLine(ProcName As String, ProcKind As vbext_ProcKind) As Integer
-            Get
-                Dim p = FindProc(ProcName)
-                For i = p.Item3 To p.Item4
-                    If ProcRx.IsMatch(Text(i - 1)) Then Return i
-                Next
-                Return p.Item3
             End Get
         End Property
         Private Function FindProc(name As String) As Tuple(Of String, vbext_ProcKind, Integer, Integer)

@@ -101,11 +101,6 @@ Namespace Microsoft.Office.Interop.Excel
                 Return Workbook.SheetList.IndexOf(Me) + 1
             End Get
         End Property
-        Public ReadOnly Property CodeName As String
-            Get
-                Return "Sheet" & Index
-            End Get
-        End Property
 
         Public Property Visible As XlSheetVisibility
             Get
@@ -506,17 +501,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public Sub Delete()
             Sheet.Links.Remove(Me)
             Sheet.Touch()
-        End Sub
-        ''' <summary>Goes to the link: a place in the workbook is selected; an outside address is handed to the system.</summary>
-        Public Sub Follow(Optional NewWindow As Object = Nothing)
-            If Not String.IsNullOrEmpty(SubAddress) Then
-                Dim s = SubAddress, bang = s.LastIndexOf("!"c)
-                Dim sh = If(bang < 0, Sheet, Sheet.Workbook.SheetList.First(Function(x) x.Name = s.Substring(0, bang).Trim("'"c)))
-                sh.Activate()
-                sh.Range(s.Substring(bang + 1)).Select()
-            ElseIf Not String.IsNullOrEmpty(Address) Then
-                Process.Start(Address)
-            End If
         End Sub
     End Class
 
