@@ -7,13 +7,13 @@ Public Class AreaRandomSort_Form
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Errors are ignored, so a failing step is skipped and the completion message still shows.
+        ' A failing step is skipped; the completion message shows only when no step failed.
         On Error Resume Next
         Dim rng1 As Excel.Range
         Dim i As Long, J As Long, m As Long, N As Long
         Dim R1 As Integer, C1 As Integer, R2 As Integer, C2 As Integer
         Dim vo As Object
-        Dim V1 As String, V2 As String
+        Dim V1 As Object, V2 As Object
         Dim t1 As Date, r0 As System.Random
         '----
 
@@ -29,8 +29,8 @@ Public Class AreaRandomSort_Form
         N = rng1.Columns.Count
         '-----定义
         t1 = Date.Now
-        ' The seed is the current second, from 0 to 59.
-        r0 = New Random(t1.Second)
+        ' Seeded from the clock's ticks, so runs in the same second of a minute differ.
+        r0 = New Random()
         ' For a range of more than one cell, Value is a 1-based two-dimensional array, which the
         ' check above guarantees, so vo(row, col) indexing works.
         vo = rng1.Value
@@ -45,8 +45,8 @@ Public Class AreaRandomSort_Form
                 C2 = r0.Next(1, N + 1)
                 V1 = vo(R1, C1)
                 V2 = vo(R2, C2)
-                ' Empty cells read as Nothing and are written back as empty strings. Every value
-                ' passes through a String variable.
+                ' Empty cells read as Nothing and are written back as empty strings. Values keep
+                ' their type (dates, numbers, Booleans), as they are swapped as objects.
                 If V1 Is Nothing Then V1 = ""
                 If V2 Is Nothing Then V2 = ""
                 vo(R1, C1) = V2
@@ -118,6 +118,7 @@ Public Class AreaRandomSort_Form
         End If
         ' The whole array is written back in one call.
         rng1.Resize(m, N).Value = vo
+        If Err.Number <> 0 Then Call Comm.MSGTT("随机排序失败: " & Err.Description, MsgBoxStyle.OkOnly, "表格工具箱") : Exit Sub
         Call Comm.MSGTT("已完成随机排序", MsgBoxStyle.OkOnly, "表格工具箱")
     End Sub
 

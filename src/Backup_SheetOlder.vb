@@ -24,6 +24,7 @@ Module Backup_SheetOlder
         Next
         Exit Function
 ErrorHandler:
+        GLB.xlApp.DisplayAlerts = True
         Comm.PR("ClearBackupSheet: " & Err.Description)
     End Function
 End Module

@@ -127,21 +127,14 @@ L0:     Call Comm.PR(Err.Description)
             Exit Sub
         Else
 
-            ' Duplicate names are only checked when adding. In edit mode, an existing file with
-            ' the chosen name is overwritten.
-            If Me.m_EditFunName = "" Then
+            ' A name other than the one being edited must be free, so another function's file is
+            ' never overwritten.
+            If Me.m_EditFunName <> strFunName Then
                 If g_FunDic.ContainsKey(strFunName) Then
                     Call Comm.MSGTT("该函数名已经存在！请输入其他函数名。", MsgBoxStyle.OkOnly, "表格工具箱")
                     Exit Sub
                 End If
             End If
-        End If
-
-        ' When editing, the old function file is deleted before the new one is written, so a
-        ' renamed function leaves no old file behind. Any error after this point jumps to L0 with
-        ' the old file already gone.
-        If Me.m_EditFunName <> "" Then
-            Call DeleteBas(Me.m_EditFunName)
         End If
 
         '新建函数代码文件，并写入信息
@@ -153,12 +146,23 @@ L0:     Call Comm.PR(Err.Description)
             End If
         End Using
 
+        ' When editing under a new name, the old function file is deleted only after the new one
+        ' is written, so a failed write keeps the old file.
+        If Me.m_EditFunName <> "" And StrComp(Me.m_EditFunName, strFunName, CompareMethod.Text) <> 0 Then
+            Call DeleteBas(Me.m_EditFunName)
+        End If
+
         ReadBasFrm_UserRibbonSetting()   '重新载入代码文件
         Call GLB.Dlg_MacroBox.RefreshClass("")
         Call Comm.MSGTT("完成操作！", MsgBoxStyle.OkOnly, "表格工具箱")
         Me.Close()
         Exit Sub
 L0:     Call Comm.MSGTT("操作失败(错误号:" & Err.Number & "): " & Err.Description, MsgBoxStyle.OkOnly, "表格工具箱")
+    End Sub
+
+    Private Sub BasEdit_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        ' Image.FromFile keeps the GIF open until the image is disposed.
+        If Me.PictureBox1.Image IsNot Nothing Then Me.PictureBox1.Image.Dispose()
     End Sub
 
     Private Sub Btn_cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_cancel.Click
@@ -199,6 +203,7 @@ L0:     Call Comm.MSGTT("操作失败(错误号:" & Err.Number & "): " & Err.Des
             If Me.PictureBox1.Image IsNot Nothing Then
                 Me.PictureBox1.Image.Dispose()
             End If
+            Me.PictureBox1.Image = Nothing
             IO.File.Copy(strName, strPath, True)
             Me.m_helpGifPath = strPath
             Me.PictureBox1.Image = Image.FromFile(strPath)

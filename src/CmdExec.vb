@@ -25,14 +25,16 @@ Module CmdExec
         Try
 
             If Ps.Start Then '开始进程
+                '输出在等待时就读取，输出很多时进程不会因管道写满而阻塞
+                Dim reading As System.Threading.Tasks.Task(Of String) = Ps.StandardOutput.ReadToEndAsync()
 
                 If seconds = 0 Then
                     Ps.WaitForExit() '这里无限等待进程结束
-                Else
-                    Ps.WaitForExit(seconds) '等待进程结束，等待时间为指定的毫秒
+                ElseIf Not Ps.WaitForExit(seconds * 1000) Then '等待进程结束，等待时间为指定的秒数
+                    Ps.Kill() '超时则结束进程
                 End If
 
-                output = Ps.StandardOutput.ReadToEnd '读取进程的输出
+                output = reading.Result '读取进程的输出
                 Debug.Print(output)
             End If
         Catch ex As Exception

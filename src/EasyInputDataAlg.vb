@@ -122,7 +122,7 @@ Public Class EasyInputDataAlg
         Dim idx As Integer
         Dim s As String = UCase(sv)
         For idx = 0 To L_CN.Count - 1
-            If Not (L_CN(idx).IndexOf(s) = -1) Then
+            If Not (UCase(L_CN(idx)).IndexOf(s) = -1) Then
                 If (rlt.ContainsKey(L_CN(idx))) Then
                 Else
                     rlt.Add(L_CN(idx), 0)

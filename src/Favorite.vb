@@ -122,10 +122,13 @@ Row_err:
         ' The designer image list holds only box.ico, so a count of 1 or less means the Excel
         ' icons are not loaded yet.
         If bAbsolute Or ImageList_Icons.Images.Count <= 1 Then
+            ' box.ico is kept: rows without a loaded icon still show it.
+            Dim boxIco As Image = ImageList_Icons.Images("box.ico")
             ImageList_Icons.Images.Clear()
+            ImageList_Icons.Images.Add("box.ico", boxIco)
             Dim icon As stdole.IPictureDisp
             Dim icoName As String
-            For Each im In m_MsoDic
+            For Each im In m_MsoDic.ToList()
                 icoName = im.Value
                 icon = GLB.xlApp.CommandBars.GetImageMso(icoName, 32, 32)
                 If Not icon Is Nothing Then
@@ -247,9 +250,12 @@ brd:
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         On Error Resume Next
         '将本下端列表数据存入，需同步存入自定义Excel。
-        WriteFavSetting() '写配置文件
-        ' Settings are written before the ribbon data is built. Under Resume Next, a failed write
-        ' does not stop the reload.
+        ' Settings are written before the ribbon data is built. A failed write keeps the window
+        ' open with the user's edits.
+        If Not WriteFavSetting() Then '写配置文件
+            ShowStateBoth("保存失败！请检查配置文件是否可写。")
+            Exit Sub
+        End If
         WriteFinFavData(GenFavData())
         ShowState("已保存！如未生效请重启Excel")
         Me.Close()

@@ -125,7 +125,7 @@ Module FocusSame
                 If r.Value.ToString.Trim = s Then
                     m_LstRange.Add(r)
                     m_LstColor.Add(r.Interior.Color)
-                    r.Interior.Color = m_gFocusSameColor
+                    r.Interior.Color = System.Drawing.ColorTranslator.ToOle(m_gFocusSameColor)
                 End If
 
             End If

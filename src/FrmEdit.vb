@@ -29,6 +29,8 @@ Public Class FrmEdit
         cps = m_vbpro.VBComponents
         cps.Remove(m_comp)
         xlApp.VBE.MainWindow.Visible = False
+        ' Image.FromFile keeps the GIF open until the image is disposed.
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
     End Sub
 
 
@@ -137,17 +139,13 @@ L1:     PR(Err.Description)
             Exit Sub
         End If
 
-        ' The duplicate check runs only when adding. When editing, the old entry is deleted next,
-        ' so its own name is free again.
-        If m_EditFunName = "" Then
+        ' A name other than the one being edited must be free, so another form's folder is never
+        ' overwritten.
+        If m_EditFunName <> StrFunName Then
             If g_FunDic.ContainsKey(StrFunName) Then
                 MSGTT("该函数名已经存在！请输入其他函数名。", MsgBoxStyle.OkOnly, "方方格子")
                 Exit Sub
             End If
-        End If
-
-        If m_EditFunName <> "" Then
-            DeleteFrm(m_EditFunName)
         End If
 
         Dim DirName As String
@@ -174,6 +172,10 @@ L1:     PR(Err.Description)
         ' After export the form lives only in the library folder and no longer in the workbook.
         m_vbpro.VBComponents.Remove(m_comp)
         xlApp.VBE.MainWindow.Visible = False
+        ' The old entry of a renamed form is deleted only once the new one is saved.
+        If m_EditFunName <> "" And StrComp(m_EditFunName, StrFunName, CompareMethod.Text) <> 0 Then
+            DeleteFrm(m_EditFunName)
+        End If
 
         ReadBasFrm_UserRibbonSetting()
         Dlg_MacroBox.RefreshClass("")
@@ -243,6 +245,7 @@ L0:     MSGTT("操作失败(错误号:" & Err.Number & "): " & Err.Description, 
         ' Image.FromFile keeps the file locked until the image is disposed. Without this,
         ' overwriting the same GIF would fail.
         If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
+        PictureBox1.Image = Nothing
         System.IO.File.Copy(StrSrcGif, StrGif, True)
         m_helpGifPath = StrGif
         PictureBox1.Image = Image.FromFile(StrGif)  '显示

@@ -33,19 +33,23 @@ Public Class FrmWndDetc
             ' failure is reported.
             On Error GoTo 2
             p = .VBComponents.Add(vbext_ComponentType.vbext_ct_StdModule)
-            p.CodeModule.InsertLines(1, "Sub VelnoMex_ShowFrm(byref s as bool)")
+            p.CodeModule.InsertLines(1, "Sub VelnoMex_ShowFrm(byref s as string)")
             p.CodeModule.InsertLines(2, "On Error Resume Next")
             p.CodeModule.InsertLines(3, "VBA.UserForms.Add(s).show vbmodless")
             p.CodeModule.InsertLines(4, "End Sub")
-            GLB.xlApp.Run(p.Name & ".VelnoMex_ShowFrm", vbcmp.Name)
+            GLB.xlApp.Run(p.Name & ".VelnoMex_ShowFrm", funName)
             .VBComponents.Remove(p)
         End With
         ' Skips the cleanup and report labels on success.
         Exit Function
 2:
+        ' The error is kept before On Error clears it, so the report names it.
+        Dim errNo As Integer = Err.Number, errDesc As String = Err.Description
         ' Lets the report still run even if removing the module fails.
         On Error Resume Next
         wb.VBProject.VBComponents.Remove(p)
+        Err.Number = errNo
+        Err.Description = errDesc
 ' Label 2 falls through to here, so every failure ends with the status message.
 errr:
         ModUtility.ShowStateBoth("状态:窗体 " & funName & ",执行失败(错误号:" & Err.Number & "): " & Err.Description)

@@ -63,6 +63,8 @@ Public Class Help_Form
             ' The upload file name is fixed, so each post overwrites the last copy. It also
             ' becomes the title sent to the service.
             filepath = IO.Path.Combine(GLB.AppPath, "DownLoad\UploadExcelFile") + sext
+            ' The old copy is removed first, so a failed save cannot send the last post's file.
+            If IO.File.Exists(filepath) Then IO.File.Delete(filepath)
             GLB.xlApp.ActiveWorkbook.SaveCopyAs(filepath)
         Else '选定的工作表
             Dim rg As Excel.Range

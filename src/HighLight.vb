@@ -254,7 +254,7 @@ L0:
         ' Flag is set before painting, so a failed paint is still undone.
         m_bHLSaved = True
 
-        rTarget.Interior.Color = m_HL_Color
+        rTarget.Interior.Color = System.Drawing.ColorTranslator.ToOle(m_HL_Color)
 
         Exit Function
 L1:

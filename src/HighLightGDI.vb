@@ -243,8 +243,6 @@ Module HighLightGDI
         API.DeleteObject(h_brush)
         API.DeleteObject(ppen)
 
-        API.ReleaseDC(hWndWin, ret)
-
     End Sub
 
     ''' <summary>

@@ -39,6 +39,10 @@ Module HookKeyBoard
             HookScroll.UnhookWindowsHookEx(hHookProc_KeyBoard)
             hHookProc_KeyBoard = 0
         End If
+        If (hHookProc_KeyBoard_LL <> 0) Then
+            HookScroll.UnhookWindowsHookEx(hHookProc_KeyBoard_LL)
+            hHookProc_KeyBoard_LL = 0
+        End If
     End Sub
 
     Function my_KeyBoardproc(ByVal nCode As Integer, ByVal wParam As Integer, ByVal lParam As IntPtr) As Integer
@@ -53,54 +57,53 @@ Module HookKeyBoard
             Return rst
         End If
         If Not (g_EnableShortcutKey) Then
-            rst = 0
+            rst = HookScroll.CallNextHookEx(hHookProc_KeyBoard, nCode, wParam, lParam)
             Return rst
         End If
 
         If wParam = g_FastPasteKc.nkey And wParam > 0 Then
             lp = lParam.ToInt32
-            ' Bit 31 set means the key is being released, so the paste fires once per press.
-            If ((lp And &H80000000) <> 0) Then
-                PR("lp: " & lp)
-                ctrl = False
-                shift = False
-                alt = False
+            PR("lp: " & lp)
+            ctrl = False
+            shift = False
+            alt = False
 
-                If (API.GetAsyncKeyState(Windows.Forms.Keys.ControlKey) And &H8000) Then ctrl = True
-                If (API.GetAsyncKeyState(Windows.Forms.Keys.ShiftKey) And &H8000) Then shift = True
-                If (API.GetAsyncKeyState(Windows.Forms.Keys.Menu) And &H8000) Then alt = True
-                If (g_FastPasteKc.isControl = ctrl And g_FastPasteKc.isShift = shift And g_FastPasteKc.isAlt = alt) Then
-                    FastKey_PasteValue()
-                    ' Returning 1 swallows the key, so Excel does not also act on it.
-                    rst = 1
-                    Return rst
-                End If
+            If (API.GetAsyncKeyState(Windows.Forms.Keys.ControlKey) And &H8000) Then ctrl = True
+            If (API.GetAsyncKeyState(Windows.Forms.Keys.ShiftKey) And &H8000) Then shift = True
+            If (API.GetAsyncKeyState(Windows.Forms.Keys.Menu) And &H8000) Then alt = True
+            If (g_FastPasteKc.isControl = ctrl And g_FastPasteKc.isShift = shift And g_FastPasteKc.isAlt = alt) Then
+                ' Bit 31 set means the key is being released, so the paste fires once per press.
+                If ((lp And &H80000000) <> 0) Then FastKey_PasteValue()
+                ' Returning 1 swallows both the press and the release, so Excel does not also act
+                ' on the key.
+                rst = 1
+                Return rst
             End If
 
         End If
-        rst = 0
+        rst = HookScroll.CallNextHookEx(hHookProc_KeyBoard, nCode, wParam, lParam)
         Return rst
     End Function
 
     ''' <summary>
-    ''' Only logs, and always returns 0, so keys pass through unchanged.
+    ''' Only logs, and passes every key on to the next hook unchanged.
     ''' </summary>
     Function my_KeyBoard_LLproc(ByVal nCode As Integer, ByVal wParam As Integer, ByVal lParam As IntPtr) As Integer
         Dim rst As Integer = 0
         If nCode < 0 Then
-            rst = HookScroll.CallNextHookEx(hHookProc_KeyBoard, nCode, wParam, lParam)
+            rst = HookScroll.CallNextHookEx(hHookProc_KeyBoard_LL, nCode, wParam, lParam)
             Return rst
         End If
         If nCode = HookScroll.HookCode.HC_ACTION Then
             If Not (g_EnableShortcutKey) Then
-                rst = 0
+                rst = HookScroll.CallNextHookEx(hHookProc_KeyBoard_LL, nCode, wParam, lParam)
                 Return rst
             End If
             PR("LL wParam: " & wParam)
 
 
         End If
-        rst = 0
+        rst = HookScroll.CallNextHookEx(hHookProc_KeyBoard_LL, nCode, wParam, lParam)
         Return rst
     End Function
 End Module

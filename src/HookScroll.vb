@@ -375,6 +375,8 @@ Module HookScroll
 
                 End Try
             End If
+            ' The message is always passed on, so other hooks in the chain still see it.
+            i = CallNextHookEx(hHookProc_WPCRet, nCode, wParam, lParam)
         End If
         Return i
     End Function
@@ -394,6 +396,7 @@ Module HookScroll
                     i = 0
                 End If
             End If
+            i = CallNextHookEx(hHookProc_Mouse, nCode, wParam, lParam)
         End If
         Return i
     End Function
@@ -428,10 +431,10 @@ Module HookScroll
                 System.Threading.Thread.Sleep(10)
                 If hookevent_flag > 0 Then
                     System.Threading.Thread.Sleep(50)
-                    HighLight.GDI_Scroll_InHook()
-                    ' Cleared after the redraw, so events arriving while it runs lead to no second
+                    ' Cleared before the redraw, so events arriving while it runs lead to a second
                     ' redraw.
                     hookevent_flag = 0
+                    HighLight.GDI_Scroll_InHook()
                 End If
             End While
         Catch ex

@@ -4,8 +4,9 @@ Imports System.Xml
 Module ModXmlOp
 
     ''' <summary>
-    ''' Returns True whenever it completes; the LastEdit value is read but not passed out. With
-    ''' no error handler, a missing file, LastEdit element or attribute throws to the caller.
+    ''' Returns True whenever it completes; the LastEdit element's "refreshed" value (as
+    ''' WriteUserRibbonSetting stores it) is read but not passed out. With no error handler, a
+    ''' missing file, LastEdit element or attribute throws to the caller.
     ''' </summary>
     Public Function ReadRefreshed() As Boolean
 
@@ -20,7 +21,7 @@ Module ModXmlOp
         ' collapses the doubled separator when opening the path.
         xmlDoc.Load(GLB.AppPath & "\\Config\\UserSetting.xml")
         xmlElem = xmlDoc.DocumentElement.SelectSingleNode("LastEdit")
-        strLastEdit = xmlElem.Attributes.GetNamedItem("LastEdit").Value
+        strLastEdit = xmlElem.Attributes.GetNamedItem("refreshed").Value
 
         xmlDoc = Nothing
         Return True

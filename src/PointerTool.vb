@@ -176,7 +176,7 @@ Module PointerTool
       If oSh.Shapes.Count > 0 Then
           For i = oSh.Shapes.Count To 1 Step -1
               If oSh.Shapes(i).Name Like "VelnoMexPointerAc*" Then
-                  oSh.Shapes(i).Name = PointerPrefix & Format(Now, "yyyymmddhhmmss")
+                  oSh.Shapes(i).Name = PointerPrefix & Format(Now, "yyyymmddhhmmss") & "_" & i
               End If
           Next i
       End If

@@ -232,8 +232,8 @@ Public Class SameOrDifferent_Form
                 If Not dic.ContainsKey(val) Then
                     dic.Add(val, addr)
                 Else
-                    ' Example: "x" in A1 and A3 gives "$A$1,$A$3", which Range() later accepts as
-                    ' one multi-area reference.
+                    ' Example: "x" in A1 and A3 gives "$A$1,$A$3", which is later split at the
+                    ' commas.
                     dic(val) = dic(val) & "," & addr
                 End If
             Next
@@ -314,18 +314,20 @@ Public Class SameOrDifferent_Form
             Exit Sub
         End If
         Dim i As Integer
-        Dim fmla As String = ""
-        ' All entries are joined into one comma-separated reference so that a single Select covers
-        ' every cell.
+        Dim fmla As Range = Nothing
+        ' All addresses are joined with Union so that a single Select covers every cell; Range
+        ' takes no more than 255 characters of reference text, so each address goes alone.
         For i = 0 To LstAddr.Count - 1
-            If i = 0 Then
-                fmla = LstAddr(i)
-            Else
-                fmla = fmla & "," & LstAddr(i)
-            End If
+            For Each a As String In LstAddr(i).Split(","c)
+                If fmla Is Nothing Then
+                    fmla = rng.Worksheet.Range(a)
+                Else
+                    fmla = xlApp.Union(fmla, rng.Worksheet.Range(a))
+                End If
+            Next
         Next
 
-        rng.Worksheet.Range(fmla).Select()
+        fmla.Select()
 
     End Sub
 
@@ -344,9 +346,11 @@ Public Class SameOrDifferent_Form
         Dim fmla As String = ""
         Dim sht As Worksheet = rng.Worksheet
         For i = 0 To LstAddr.Count - 1
-            ' Each entry may itself be several addresses. RGB(255, 255, 128) = 255 + 255*256 +
-            ' 128*65536 = 8454143.
-            sht.Range(LstAddr(i)).Interior.Color = RGB(255, 255, 128)
+            ' Each entry may itself be several addresses, too many for one Range text, so each is
+            ' coloured alone. RGB(255, 255, 128) = 255 + 255*256 + 128*65536 = 8454143.
+            For Each a As String In LstAddr(i).Split(","c)
+                sht.Range(a).Interior.Color = RGB(255, 255, 128)
+            Next
         Next
         sht = Nothing
     End Sub

@@ -5,7 +5,7 @@ Module SubClass
   ''' <summary>
   ''' Windows calls through this signature, so all four arguments must stay pointer-sized (IntPtr).
   ''' </summary>
-  Public Delegate Function FUN_SubWndProc(ByVal hwnd As IntPtr, ByVal MSG As IntPtr, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Integer '回调函数需要独立位于模块中
+  Public Delegate Function FUN_SubWndProc(ByVal hwnd As IntPtr, ByVal MSG As IntPtr, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr '回调函数需要独立位于模块中
 
   Public Const WM_MOVE  As Integer = &H3
   Public Const GWL_WNDPROC& = (-4)
@@ -14,13 +14,20 @@ Module SubClass
                                                                       ByVal nIndex As IntPtr, _
                                                                       ByVal dwNewLong As FUN_SubWndProc) _
                                                                       As FUN_SubWndProc
+  ''' <summary>
+  ''' In a 64-bit process only SetWindowLongPtr replaces the pointer-sized window procedure.
+  ''' </summary>
+  Declare Function SetWindowLongPtr Lib "user32" Alias "SetWindowLongPtrA" (ByVal hwnd As IntPtr, _
+                                                                            ByVal nIndex As IntPtr, _
+                                                                            ByVal dwNewLong As FUN_SubWndProc) _
+                                                                            As FUN_SubWndProc
 
   Declare Function CallWindowProc Lib "user32" Alias "CallWindowProcA" (ByVal lpPrevWndFunc As FUN_SubWndProc, _
                                                                         ByVal hwnd As IntPtr, _
                                                                         ByVal MSG As IntPtr, _
                                                                         ByVal wParam As IntPtr, _
                                                                         ByVal lParam As IntPtr) _
-                                                                        As Integer
+                                                                        As IntPtr
   Public PrevWndProc As FUN_SubWndProc '储存原来的窗口过程(函数指针)
 
   ''' <summary>
@@ -30,7 +37,7 @@ Module SubClass
   Public NewWndProc As New FUN_SubWndProc(AddressOf SubWndProc) '生成新的窗口过程(函数指针)
 
   Function SubWndProc(ByVal hwnd As IntPtr, ByVal MSG As IntPtr, ByVal wParam As IntPtr, ByVal lParam As IntPtr _
-                     ) As Integer
+                     ) As IntPtr
 
       Select Case MSG
 
@@ -50,13 +57,21 @@ Module SubClass
 
     ' Call once per StopSubClass: the value returned here is the original procedure that
     ' StopSubClass puts back.
-    PrevWndProc = SetWindowLong(GLB.xlApp.Hwnd, GWL_WNDPROC, NewWndProc)
+    If IntPtr.Size = 8 Then
+      PrevWndProc = SetWindowLongPtr(GLB.xlApp.Hwnd, GWL_WNDPROC, NewWndProc)
+    Else
+      PrevWndProc = SetWindowLong(GLB.xlApp.Hwnd, GWL_WNDPROC, NewWndProc)
+    End If
 
   End Sub
   Sub StopSubClass()
 
     ' Until this runs, every message to the Excel window goes through SubWndProc.
-    SetWindowLong(xlApp.Hwnd, GWL_WNDPROC, PrevWndProc)
+    If IntPtr.Size = 8 Then
+      SetWindowLongPtr(xlApp.Hwnd, GWL_WNDPROC, PrevWndProc)
+    Else
+      SetWindowLong(xlApp.Hwnd, GWL_WNDPROC, PrevWndProc)
+    End If
 
   End Sub
 

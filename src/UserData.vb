@@ -128,19 +128,20 @@ Module UserData
             End If
             If IO.File.Exists(basPath) Then
                 GetBasInfo(basPath, f, tp, note)
-                sr = New IO.FileStream(basPath, IO.FileMode.Open)
+                sr = New IO.FileStream(basPath, IO.FileMode.Open, IO.FileAccess.Read)
                 binary = UserData.ConvertStreamToByteBuffer(sr)
                 sr.Close()
             Else
                 binary = Nothing
             End If
             If IO.File.Exists(picPath) Then
-                sr = New IO.FileStream(picPath, IO.FileMode.Open)
+                sr = New IO.FileStream(picPath, IO.FileMode.Open, IO.FileAccess.Read)
                 picture = UserData.ConvertStreamToByteBuffer(sr)
                 sr.Close()
             Else
                 picture = Nothing
             End If
+            result = False
             result = client.UpLoadFunFile(binary, st & ".bas", st, tp, f, picture)
             If result Then
                 count += 1

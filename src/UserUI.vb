@@ -328,11 +328,12 @@ Imports System.Runtime.InteropServices
     Public Sub toggleBtn_act(control As IRibbonControl, pressed As Boolean)
         On Error Resume Next
 
-        ' Same Ctrl rule as btn_act. The early exit also skips InvalidateControl, so this
-        ' control's label and pressed state are not fetched again for this press.
+        ' Same Ctrl rule as btn_act. The tool is not toggled, so the control is invalidated for
+        ' Office to fetch its unchanged label and pressed state again.
         If IsCtrlON() Then
             Call PR("ShowCommGifHelp" & control.Id)
             Call ShowCommGifHelp(control.Id)
+            ribbon.InvalidateControl(control.Id)
             Exit Sub
 
         End If

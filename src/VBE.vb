@@ -37,16 +37,19 @@ Module VBE
             With .CodeModule
                 Dim procCount As Integer = 0
                 Dim procLine As Long = .CountOfDeclarationLines + 1
-                Dim tmpProcName As String = .ProcOfLine(procLine, Nothing)
+                ' ProcOfLine gives the kind too (Sub/Function or Property Get, Let, Set), which
+                ' ProcCountLines needs to find the procedure.
+                Dim procKind As Microsoft.Vbe.Interop.vbext_ProcKind
+                Dim tmpProcName As String = .ProcOfLine(procLine, procKind)
 
                 Do While procLine < .CountOfLines
                     procCount += 1
-                    ReDim Preserve procs(procCount)
+                    ReDim Preserve procs(procCount - 1)
                     procs(procCount - 1) = tmpProcName
                     ' ProcCountLines covers the whole procedure, so adding it jumps straight to
                     ' the first line of the next procedure.
-                    procLine = procLine + .ProcCountLines(tmpProcName, Nothing)
-                    tmpProcName = .ProcOfLine(procLine, Nothing)
+                    procLine = procLine + .ProcCountLines(tmpProcName, procKind)
+                    tmpProcName = .ProcOfLine(procLine, procKind)
                 Loop
             End With
         End With
@@ -65,14 +68,17 @@ Module VBE
             With .CodeModule
                 Dim procCount As Integer = 0
                 Dim procLine As Long = .CountOfDeclarationLines + 1
-                Dim tmpProcName As String = .ProcOfLine(procLine, Nothing)
+                ' ProcOfLine gives the kind too (Sub/Function or Property Get, Let, Set), which
+                ' ProcCountLines needs to find the procedure.
+                Dim procKind As Microsoft.Vbe.Interop.vbext_ProcKind
+                Dim tmpProcName As String = .ProcOfLine(procLine, procKind)
 
                 Do While procLine < .CountOfLines
                     procCount += 1
-                    ReDim Preserve procs(procCount)
+                    ReDim Preserve procs(procCount - 1)
                     procs(procCount - 1) = tmpProcName
-                    procLine = procLine + .ProcCountLines(tmpProcName, Nothing)
-                    tmpProcName = .ProcOfLine(procLine, Nothing)
+                    procLine = procLine + .ProcCountLines(tmpProcName, procKind)
+                    tmpProcName = .ProcOfLine(procLine, procKind)
                 Loop
             End With
         End With

@@ -181,7 +181,7 @@ L0:
             Dim pic As stdole.IPictureDisp
             Dim sKey As String
             Dim oImage As Image
-            For Each s As KeyValuePair(Of String, String) In m_MsoDic
+            For Each s As KeyValuePair(Of String, String) In m_MsoDic.ToList()
                 sKey = s.Value
                 ' Images are requested at 32x32, and ImageList_Icons scales each one to its 20x20
                 ' ImageSize.
@@ -415,10 +415,11 @@ L0:
     ''' 显示/不显示
     ''' </summary>
     Private Sub btn_display_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_display.Click
-        ' Toggles visibility. 32001 marks a hidden item; showing it again gives order 32000.
-        ' Hiding also clears the icon first. That refresh reloads m_OrderNo from the dictionary,
-        ' which still holds the old number, so DoChangeOrderNo receives the right old value.
-        If m_OrderNo = 32001 Then
+        ' Toggles visibility. An order outside 1 to 32000 (32001 marks a hidden item) is shown as
+        ' hidden; showing it again gives order 32000. Hiding also clears the icon first. That
+        ' refresh reloads m_OrderNo from the dictionary, which still holds the old number, so
+        ' DoChangeOrderNo receives the right old value.
+        If Not (m_OrderNo > 0 And m_OrderNo < 32001) Then
             m_NewOrderNo = 32000
         ElseIf m_OrderNo < 32001 Then
             m_NewOrderNo = 32001

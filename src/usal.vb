@@ -29,7 +29,9 @@ Module usal
                             rng1.NumberFormatLocal = ""
                             rng1.Formula = str
                         Else
-                            ' Text without a leading = gets one, so 1+2 becomes =1+2.
+                            ' Text without a leading = gets one, so 1+2 becomes =1+2; the text
+                            ' format is reset here too.
+                            rng1.NumberFormatLocal = ""
                             rng1.Formula = "=" & str
                         End If
                     End If
@@ -1105,7 +1107,7 @@ L1:
             icou = icou + 1
 
         Next
-        ws1.Range(rc, rc.Offset(icou - 1, 0)).AutoFit()
+        ws1.Range(rc, rc.Offset(icou - 1, 0)).Columns.AutoFit()
 
 
         Backup_Sheet.Backup_DoOK("工作表目录")

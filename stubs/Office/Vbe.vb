@@ -228,12 +228,12 @@ Namespace Microsoft.Vbe.Interop
         End Function
         Public ReadOnly Property ProcCountLines(ProcName As String, ProcKind As vbext_ProcKind) As Integer
             Get
-                Dim p = FindProc(ProcName)
+                Dim p = FindProc(ProcName, ProcKind)
                 Return p.Item4 - p.Item3 + 1
             End Get
         End Property
-        Private Function FindProc(name As String) As Tuple(Of String, vbext_ProcKind, Integer, Integer)
-            Dim p = Procedures().FirstOrDefault(Function(x) String.Equals(x.Item1, name, StringComparison.OrdinalIgnoreCase))
+        Private Function FindProc(name As String, kind As vbext_ProcKind) As Tuple(Of String, vbext_ProcKind, Integer, Integer)
+            Dim p = Procedures().FirstOrDefault(Function(x) x.Item2 = kind AndAlso String.Equals(x.Item1, name, StringComparison.OrdinalIgnoreCase))
             If p Is Nothing Then Throw New COMException("Sub or Function not defined")
             Return p
         End Function

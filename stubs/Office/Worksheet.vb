@@ -159,6 +159,8 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property Range(Cell1 As Object, Optional Cell2 As Object = Nothing) As Range
             Get
+                ' Excel refuses a reference text longer than 255 characters.
+                If TypeOf Cell1 Is String AndAlso CStr(Cell1).Length > 255 Then Throw New COMException("Method 'Range' of object '_Worksheet' failed")
                 Dim r1 As Range = If(TypeOf Cell1 Is Range, CType(Cell1, Range), New Range(Me, ParseAddress(CStr(Cell1))))
                 If Cell2 Is Nothing Then Return r1
                 Dim r2 As Range = If(TypeOf Cell2 Is Range, CType(Cell2, Range), New Range(Me, ParseAddress(CStr(Cell2))))

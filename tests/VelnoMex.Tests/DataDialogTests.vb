@@ -89,6 +89,14 @@ Public Class DataDialogTests
             Next
             Pick(h, f.Textbox_rng1, "A1")
             Assert.Contains("选区内的单元格只有一个", Click(f.Button1))
+            ' Dates and Booleans keep their kind; a protected sheet is not reported as done.
+            h.Sheet.Range("A1:B1").Value = New Object() {#1/5/2024#, True}
+            Pick(h, f.Textbox_rng1, "A1:B1")
+            f.RadioButton1.Checked = True
+            Click(f.Button1)
+            Assert.Equal({"Boolean", "Date"}, {h.Sheet.Range("A1").Value, h.Sheet.Range("B1").Value}.Select(Function(v) TypeName(v)).OrderBy(Function(x) x))
+            h.Sheet.Protect()
+            Assert.DoesNotContain("已完成随机排序", Click(f.Button1))
         End Using
     End Sub
 
@@ -176,6 +184,18 @@ Public Class DataDialogTests
             f.CheckBox1.Checked = False
             Pick(h, f.Textbox_rng2, "D1:D4")
             Assert.Contains("列数必须一致", Click(f.Button8))
+        End Using
+        ' One value in 60 cells: its address list is longer than the 255 characters Range takes.
+        Dim many As New Host(Enumerable.Range(1, 60).Select(Function(i) New Object() {"x", Nothing, "x"}).ToArray())
+        Using f As New VelnoMex.SameOrDifferent_Form
+            f.Show()
+            Pick(many, f.Textbox_rng1, "A1:A60")
+            Pick(many, f.Textbox_rng2, "C1:C60")
+            Click(f.Button8)
+            Click(f.Button2)
+            Assert.Equal(8454143L, CLng(many.Sheet.Range("A60").Interior.Color))
+            f.LinkLabel3.GetType().GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.LinkLabel3, {New Forms.LinkLabelLinkClickedEventArgs(f.LinkLabel3.Links(0))})
+            Assert.Equal(60, CType(many.App.Selection, Range).Cells.Count)
         End Using
     End Sub
 

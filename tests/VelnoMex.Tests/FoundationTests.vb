@@ -52,9 +52,8 @@ Public Class FoundationTests
     Public Sub ListProcedures_NamesEachProcedureOfAModule()
         Dim h As New Host()
         Dim comp = h.App.ActiveWorkbook.VBProject.VBComponents.Add(Microsoft.Vbe.Interop.vbext_ComponentType.vbext_ct_StdModule)
-        comp.CodeModule.AddFromString("Option Explicit" & vbLf & "Sub One()" & vbLf & "End Sub" & vbLf & "' two" & vbLf & "Function Two(x)" & vbLf & "End Function")
-        Dim names = VelnoMex.VBE.ListProcedures(comp)
-        Assert.Equal({"One", "Two"}, names.Where(Function(n) n IsNot Nothing).ToArray())
+        comp.CodeModule.AddFromString("Option Explicit" & vbLf & "Sub One()" & vbLf & "End Sub" & vbLf & "' two" & vbLf & "Function Two(x)" & vbLf & "End Function" & vbLf & "Property Get P()" & vbLf & "End Property")
+        Assert.Equal({"One", "Two", "P"}, VelnoMex.VBE.ListProcedures(comp))
         Assert.True(VelnoMex.VBE.isVBCompExistsFun(comp, "Two"))
     End Sub
 

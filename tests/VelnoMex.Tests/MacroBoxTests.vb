@@ -117,6 +117,14 @@ Public Class MacroBoxTests
         Assert.False(File.Exists(P("BasBox", "MCF_Hello.bas")))
         Assert.Equal({"'类别=工具", "'说明=问候", "Sub Hi()"}, Lines("BasBox", "MCF_Hi.bas"))
         Assert.Equal({"Hi", "Fm"}, Names(box))
+        ' Renamed in the editor to another item's name: refused, and both stay.
+        Pick(box, "Hi")
+        box.btn_edit.PerformClick()
+        ed = Find(Of BasEdit)()
+        ed.Txt_Code.Text = "Sub Fm()"
+        Assert.Contains("该函数名已经存在", Msg(Sub() ed.Btn_do.PerformClick()))
+        Assert.True(File.Exists(P("BasBox", "MCF_Hi.bas")))
+        Assert.False(File.Exists(P("BasBox", "MCF_Fm.bas")))
     End Sub
 
     <Fact>
@@ -167,9 +175,19 @@ Public Class MacroBoxTests
         Assert.Equal({"重新编辑窗体", "窗类", "录入", "MyForm"}, {ed2.Text, ed2.Cmb_Class.Text, ed2.Txt_direction.Text, ed2.Txt_name.Text})
         Assert.True(ModUtility.VBComponentExists(proj, "MyForm"))
         ed2.Cmb_Class.Text = "未分类"
+        Frm("Fm2", "窗类")
         Assert.Contains("完成操作！", Msg(Sub() ed2.Btn_do.PerformClick()))
         Assert.Equal("'类别=", Lines("FrmBox", "MyForm", "FRM.ini")(1))
         Assert.Empty(Comps(proj))
+        ' Renamed in the VBE to another library form: refused, and neither form is touched.
+        Pick(box, "MyForm")
+        box.btn_edit.PerformClick()
+        Dim ed3 = Find(Of FrmEdit)()
+        proj.VBComponents.Item("MyForm").Name = "Fm2"
+        Pump(Function() ed3.Txt_name.Text = "Fm2")
+        Assert.Contains("该函数名已经存在", Msg(Sub() ed3.Btn_do.PerformClick()))
+        Assert.Equal("'类别=窗类", Lines("FrmBox", "Fm2", "FRM.ini")(1))
+        Assert.True(File.Exists(P("FrmBox", "MyForm", "MyForm.frm")))
     End Sub
 
     <Fact>
@@ -259,6 +277,7 @@ Public Class MacroBoxTests
                             Choose(w.Lv_Fun, "Bye") : w.cmb_rightbar.SelectedIndex = 2
                             w.Button2.PerformClick()
                         End Sub)
+        Assert.True(ModXmlOp.ReadRefreshed())
         Dim x As New XmlDocument() : x.Load(P("Config", "UserSetting.xml"))
         Assert.Equal("<Function Name=""Hello"" OrderNo=""1"" MSO=""HappyFace"" RightBar=""Top"" /><Function Name=""Bye"" OrderNo=""32001"" MSO="""" RightBar=""Bottom"" />", x.DocumentElement("FunctionSetting").InnerXml)
         Assert.Equal("<Class Name=""工具"" OrderNo=""1"" MSO="""" />", x.DocumentElement("ClassSetting").InnerXml)
