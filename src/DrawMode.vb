@@ -1,7 +1,7 @@
 ''' <summary>
-''' 聚光灯的绘制方式: A the normal mode (cell colours), G the drawing mode (GDI).
+''' 聚光灯的绘制方式: Normal, the normal mode (cell colours); GDI, the drawing mode.
 ''' </summary>
 Public Enum DrawMode
-    A = 0
-    G = 1
+    Normal = 0
+    GDI = 1
 End Enum

@@ -2,7 +2,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 
 Module HighLight
 
-    Public m_HL_DrawMode As Integer = 0
+    Public m_HL_DrawMode As Integer = DrawMode.Normal
     Public m_HL_Color As System.Drawing.Color = System.Drawing.Color.Orange
     Private m_bEnableHL As Boolean = False
     Private m_bHLSaved As Boolean = False
@@ -25,7 +25,7 @@ Module HighLight
     End Function
 
     Public Sub HL_init()
-        m_HL_DrawMode = 0
+        m_HL_DrawMode = DrawMode.Normal
         m_bEnableHL = False
         m_HL_Color = System.Drawing.Color.Orange
         m_HL_Row = True
@@ -59,16 +59,16 @@ Module HighLight
         FocusSame_Clear()
         HL_ReadSettings()
         ' Yes switches to normal mode for this session only; the settings file keeps mode 1.
-        If m_HL_DrawMode = 1 Then
+        If m_HL_DrawMode = DrawMode.GDI Then
             ' GDI模式,  excel2013不支持 ，改为常规模式
             If GetExcelVersion_ByApp() >= 15.0 Then
                 If Comm.MSGTT("聚光灯高级模式暂不支持2013版本，建议使用普通模式。可在设置中修改。" + vbCrLf + vbCrLf + "是否使用普通模式", MsgBoxStyle.YesNo, "calvevo") = MsgBoxResult.Yes Then
-                    m_HL_DrawMode = 0
+                    m_HL_DrawMode = DrawMode.Normal
                 End If
             End If
         End If
         ' Any mode other than 0 runs the GDI path.
-        If m_HL_DrawMode = 0 Then
+        If m_HL_DrawMode = DrawMode.Normal Then
             '方案1
             Normal_Start()
         Else
@@ -85,7 +85,7 @@ Module HighLight
 
         FocusSame_Clear()
         ' Stops with the mode chosen at start, so the matching undo runs.
-        If m_HL_DrawMode = 0 Then
+        If m_HL_DrawMode = DrawMode.Normal Then
             Normal_Stop()
         Else
             GDI_Stop()
@@ -95,7 +95,7 @@ Module HighLight
     End Sub
 
     Public Sub HL_Clear()
-        If m_HL_DrawMode = 0 Then
+        If m_HL_DrawMode = DrawMode.Normal Then
             Normal_Clear()
         Else
             GDI_Clear()
@@ -103,7 +103,7 @@ Module HighLight
     End Sub
 
     Private Sub HL_ResetOrg()
-        If m_HL_DrawMode = 0 Then
+        If m_HL_DrawMode = DrawMode.Normal Then
             Normal_ResetOrg()
         Else
             GDI_ResetOrg()
@@ -112,7 +112,7 @@ Module HighLight
 
 
     Private Function HL_Set(ByVal sh As Object, ByVal target As Excel.Range)
-        If m_HL_DrawMode = 0 Then
+        If m_HL_DrawMode = DrawMode.Normal Then
             Normal_Set(sh, target)
         Else
             GDI_Set(sh, target)
@@ -366,7 +366,7 @@ L0:
         If IsNumeric(s) Then
             m_HL_DrawMode = Convert.ToInt32(s)
         Else
-            m_HL_DrawMode = 0
+            m_HL_DrawMode = DrawMode.Normal
         End If
 
         s = GetINI(sFile, "HighLight", "Row", "1")

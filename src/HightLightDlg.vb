@@ -30,9 +30,9 @@ Public Class HightLightDlg
 
         m_HL_Color = Text1.BackColor
         If ckMode.Checked = True Then
-            m_HL_DrawMode = DrawMode.G
+            m_HL_DrawMode = DrawMode.GDI
         Else
-            m_HL_DrawMode = DrawMode.A
+            m_HL_DrawMode = DrawMode.Normal
         End If
         HL_WriteSettings(m_HL_Color, m_HL_DrawMode, m_HL_Row, m_HL_Col)
 
@@ -78,9 +78,9 @@ L0:
         Else
             CheckCol.Checked = False
         End If
-        ' Only DrawMode.A leaves the box unchecked; any other stored value shows checked and is
-        ' saved as DrawMode.G on OK.
-        If m_HL_DrawMode = DrawMode.A Then
+        ' Only DrawMode.Normal leaves the box unchecked; any other stored value shows checked and is
+        ' saved as DrawMode.GDI on OK.
+        If m_HL_DrawMode = DrawMode.Normal Then
             ckMode.Checked = False
         Else
             ckMode.Checked = True
