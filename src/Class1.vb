@@ -47,16 +47,16 @@ Module FrmPharser
     ' 替换Begin行 返回替换后的行，失败返回空串
     Private Function Frm_RelaceBeginLine(ByVal s As String, ByVal newName As String) As String
         Dim aryStr() As String
-        Dim strs As String = ""
+        Dim strLine As String = ""
         ' The trimmed line is split on single spaces. Only a line with exactly three parts gets
         ' its third part replaced by newName. Any other shape yields an empty string, and that
         ' empty line is what gets written.
         aryStr = s.Trim.Split(" "c)
         If aryStr.Length = 3 Then
-            strs = aryStr(0) & " " & aryStr(1) & " " & newName
+            strLine = aryStr(0) & " " & aryStr(1) & " " & newName
         Else
         End If
-        Return strs
+        Return strLine
     End Function
     ' 读取Frm文本文件 内容返回到传入的Lists中  内部自动释放
     Private Function Frm_ReadText(ByVal path As String, ByRef txtList As List(Of String))
@@ -129,7 +129,7 @@ Module ModBase
         Dim lst As New Dictionary(Of String, String)
         Dim className As String = ""
         Dim direction As String = ""
-        Dim info As String = ""
+        Dim code As String = ""
         ' Each call rebuilds from disk, and every new entry starts at BAS_MAXNUM, i.e. removed
         ' until saved settings give it a position.
         ModUtility.GetFileList(ModUtility.C_BasBoxDir(), ".bas", lst, False)
@@ -141,7 +141,7 @@ Module ModBase
             Dim basName As String = ModUtility.D_Name(kv.Value)
             Dim basPath As String = kv.Key
             fun = New ModItem
-            ModUtility.GetBasInfo(basPath, className, direction, info)
+            ModUtility.GetBasInfo(basPath, className, direction, code)
             fun.mType = ModItemType.BAS
             fun.Name = basName
             fun.runName = ModUtility.C_BasRunName(basName)

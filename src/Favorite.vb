@@ -44,7 +44,7 @@ Public Class Favorite
             itmRecord.SubItems.Add(p_itm.m_type)
             itmRecord.SubItems.Add(p_itm.m_path)
             ' Hidden entries (65500 and above) show an empty order cell.
-            If p_itm.m_orderNo < 65500 Then
+            If p_itm.m_orderNo < FAV_HIDDEN Then
                 itmRecord.SubItems.Add(p_itm.m_orderNo.ToString)
             Else
                 itmRecord.SubItems.Add("")
@@ -221,7 +221,7 @@ Row_err:
         Lbl_Name.Text = m_curItem.m_name
         cmb_btnSize.SelectedIndex = If(m_curItem.m_btnSize = "large", 1, 0)  '按钮大小
         '按钮排序
-        If Not (m_curItem.m_orderNo > 0 And m_curItem.m_orderNo < 65500) Then
+        If Not (m_curItem.m_orderNo > 0 And m_curItem.m_orderNo < FAV_HIDDEN) Then
             btn_display.BackgroundImage = My.Resources.display
             btn_up.Visible = False
             btn_down.Visible = False
@@ -279,10 +279,10 @@ brd:
         On Error Resume Next
         ' Orders of 65500 and above mean the entry is hidden from the ribbon. This toggles between
         ' 65500 and 65499, so a re-shown entry lands at the end of the visible range.
-        If m_curItem.m_orderNo = 65500 Then
+        If m_curItem.m_orderNo = FAV_HIDDEN Then
             Dictionary_FavItem_SetOrderNo(g_FavDic, m_curItem.m_name, m_curItem.m_orderNo, 65499)
         Else
-            Dictionary_FavItem_SetOrderNo(g_FavDic, m_curItem.m_name, m_curItem.m_orderNo, 65500)
+            Dictionary_FavItem_SetOrderNo(g_FavDic, m_curItem.m_name, m_curItem.m_orderNo, FAV_HIDDEN)
         End If
         m_curItem = g_FavDic(m_curItem.m_name)
         RefreshLv_Item(m_curItem.m_name)
@@ -310,8 +310,7 @@ brd:
     Private Sub Lv_Icons_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Lv_Icons.Click
         If m_curItem Is Nothing Then Exit Sub
         ' Stores the image key, not the text, so the "NoIcon" item yields an empty name.
-        Dim curlcSel As String = Lv_Icons.SelectedItems(0).ImageKey
-        m_curItem.m_mso = curlcSel
+        m_curItem.m_mso = Lv_Icons.SelectedItems(0).ImageKey
         RefreshLv_Item(m_curItem.m_name)
     End Sub
 

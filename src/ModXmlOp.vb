@@ -183,7 +183,7 @@ Module ModXmlOp
             ' Or evaluates both sides; a function is kept when orderNo is below 32001 or it
             ' has a right-bar position, e.g. orderNo 32001 with RightBar "Top" is still
             ' written.
-            b = fun.orderNo < 32001 Or fun.rightBar <> ""
+            b = fun.orderNo < BAS_MAXNUM Or fun.rightBar <> ""
             If b Then
                 xmlChNode = xmlDoc.CreateElement("Function")
                 xmlChNode.SetAttribute("Name", fun.Name)
@@ -205,7 +205,7 @@ Module ModXmlOp
 
             ' Classes have no right-bar position, so only orderNo decides: 32000 is kept,
             ' 32001 dropped.
-            b = cls.orderNo < 32001
+            b = cls.orderNo < BAS_MAXNUM
             If b Then
                 xmlChNode = xmlDoc.CreateElement("Class")
                 xmlChNode.SetAttribute("Name", cls.className)
@@ -345,7 +345,7 @@ errcatch:
             cls = classKey.Value
             className = TransferToVaildRibbonString(cls.className)
 
-            If cls.orderNo < 32001 Then
+            If cls.orderNo < BAS_MAXNUM Then
                 mso = TransferToVaildRibbonString(cls.mso)
 
                 ' i counts only included classes and grows even when the menu is later
@@ -402,7 +402,7 @@ errcatch:
         i = 0
         For Each classKey In g_ClassDic
             cls = classKey.Value
-            If cls.orderNo < 32001 Then
+            If cls.orderNo < BAS_MAXNUM Then
                 className = TransferToVaildRibbonString(cls.className)
                 strOrderNo = cls.orderNo.ToString
                 mso = TransferToVaildRibbonString(cls.mso)
@@ -452,7 +452,7 @@ errcatch:
 
         For Each FunKey In g_FunDic
             F = FunKey.Value
-            If F.className = className And F.orderNo < 32001 Then
+            If F.className = className And F.orderNo < BAS_MAXNUM Then
                 ' Incremented before use, so ids start at the caller's fCount plus one.
                 fCount = fCount + 1
                 Fname = TransferToVaildRibbonString(F.Name)

@@ -64,7 +64,7 @@ Module RegKeyBoard
     Public Function FastKey_PasteValue() As Boolean
         On Error Resume Next
         Dim range As Excel.Range
-        If xlApp.WindowState = -4140 Then
+        If xlApp.WindowState = Excel.XlWindowState.xlMinimized Then
             Return False
         End If
         ' The hotkey is system-wide, so the paste only acts while Excel's own window is active.

@@ -92,7 +92,7 @@ L0:
             ' lookups depend on.
             lvItem = Lv_Class.Items.Add(item.className, item.className, "")
             ' An order number of 32001 or above marks a hidden category, which gets no order cell.
-            If item.orderNo < 32001 Then
+            If item.orderNo < BAS_MAXNUM Then
                 lvItem.SubItems.Add(item.orderNo.ToString) '该类别的排序
             End If
             '设置图标
@@ -131,7 +131,7 @@ L0:
             If item.className = className Then
                 Dim lvItem As ListViewItem
                 lvItem = Lv_Fun.Items.Add(item.Name, item.Name, "")
-                If item.orderNo < 32001 Then
+                If item.orderNo < BAS_MAXNUM Then
                     lvItem.SubItems.Add(item.orderNo.ToString) '该函数的排序
                 Else
                     lvItem.SubItems.Add("")
@@ -253,10 +253,10 @@ L0:
         '图标
         If Lv_Icons.Items.ContainsKey("NoIcon") Then
             Lv_Icons.SelectedItems.Clear()
-            Dim tag As ListViewItem = Lv_Icons.Items("NoIcon")
-            tag.Selected = True
+            Dim iconItem As ListViewItem = Lv_Icons.Items("NoIcon")
+            iconItem.Selected = True
             If isIconEnsureVisble Then
-                tag.EnsureVisible()
+                iconItem.EnsureVisible()
             End If
         End If
         m_SelectType = Rb_SelectType.TypeNone
@@ -330,10 +330,10 @@ L0:
         If m_Mso <> "" Then
             If Lv_Icons.Items.ContainsKey(m_Mso) Then
                 Lv_Icons.SelectedItems.Clear()
-                Dim tag As ListViewItem = Lv_Icons.Items(m_Mso)
-                tag.Selected = True
+                Dim iconItem As ListViewItem = Lv_Icons.Items(m_Mso)
+                iconItem.Selected = True
                 If isIconEnsureVisble Then
-                    tag.EnsureVisible()
+                    iconItem.EnsureVisible()
                 End If
             End If
         End If
@@ -351,14 +351,14 @@ L0:
         Lv_Icons.SelectedItems.Clear()
         ' Only order numbers 1 to 32000 count as shown and sortable. Zero, negative values and
         ' 32001 or above all show the "display" button and hide the up and down buttons.
-        If orderNO > 0 And orderNO < 32001 Then  '可排序
+        If orderNO > 0 And orderNO < BAS_MAXNUM Then  '可排序
             If m_MsoDic.ContainsKey(mso) Then '是有效图标
                 If Lv_Icons.Items.ContainsKey(mso) Then
                     Lv_Icons.Items.Item(mso).Selected = True
                 End If
             End If
         End If
-        If orderNO > 0 And orderNO < 32001 Then  '  可排序
+        If orderNO > 0 And orderNO < BAS_MAXNUM Then  '  可排序
             btn_display.BackgroundImage = My.Resources.forbin
             btn_up.Visible = True
             btn_down.Visible = True
@@ -419,10 +419,10 @@ L0:
         ' hidden; showing it again gives order 32000. Hiding also clears the icon first. That
         ' refresh reloads m_OrderNo from the dictionary, which still holds the old number, so
         ' DoChangeOrderNo receives the right old value.
-        If Not (m_OrderNo > 0 And m_OrderNo < 32001) Then
+        If Not (m_OrderNo > 0 And m_OrderNo < BAS_MAXNUM) Then
             m_NewOrderNo = 32000
-        ElseIf m_OrderNo < 32001 Then
-            m_NewOrderNo = 32001
+        ElseIf m_OrderNo < BAS_MAXNUM Then
+            m_NewOrderNo = BAS_MAXNUM
             m_NewMso = ""
             DoChangeIcon() '更新图标
         End If

@@ -408,7 +408,6 @@ Module usal
 #Region "可视单元格"
 
     Sub area_copyview_act()
-        Const CELL_TYPE_VISIBLE As Long = 12
         Dim r6 As Excel.Range, sh As Excel.Worksheet
 
         On Error Resume Next
@@ -424,7 +423,7 @@ Module usal
         r_goal = r_goal.Cells(1, 1)
 
         ' Only the visible cells are copied, so hidden rows and columns are left out.
-        r6.SpecialCells(CELL_TYPE_VISIBLE).Copy(r_goal)
+        r6.SpecialCells(Excel.XlCellType.xlCellTypeVisible).Copy(r_goal)
 
     End Sub
 
@@ -913,7 +912,7 @@ Module usal
     End Sub
 
     Sub del_obj_act()
-        Dim r As Excel.Range, sh As Excel.Worksheet, obj As Excel.Shape
+        Dim r As Excel.Range, sh As Excel.Worksheet, shp As Excel.Shape
 
         On Error Resume Next
         r = GLB.xlApp.Selection
@@ -922,17 +921,17 @@ Module usal
 
         If Comm.MSGTT("危险操作，确定删除？", MsgBoxStyle.OkCancel, "注意!") = MsgBoxResult.Cancel Then Exit Sub
 
-        For Each obj In sh.Shapes
+        For Each shp In sh.Shapes
             ' A shape is deleted only when its top-left cell lies in the selection, even if it
             ' extends beyond it.
-            If GLB.xlApp.Intersect(obj.TopLeftCell, r) Is Nothing Then
+            If GLB.xlApp.Intersect(shp.TopLeftCell, r) Is Nothing Then
             Else
-                obj.Delete()
+                shp.Delete()
             End If
         Next
     End Sub
     Sub del_checkbox_act()
-        Dim r As Excel.Range, sh As Excel.Worksheet, obj As Excel.Shape
+        Dim r As Excel.Range, sh As Excel.Worksheet, shp As Excel.Shape
 
         On Error Resume Next
 
@@ -942,11 +941,11 @@ Module usal
 
         If Comm.MSGTT("危险操作，确定删除？", MsgBoxStyle.OkCancel, "注意!") = MsgBoxResult.Cancel Then Exit Sub
 
-        For Each obj In sh.Shapes
-            If obj.Type = MsoShapeType.msoFormControl AndAlso obj.FormControlType = Excel.XlFormControl.xlCheckBox Then
-                If GLB.xlApp.Intersect(obj.TopLeftCell, r) Is Nothing Then
+        For Each shp In sh.Shapes
+            If shp.Type = MsoShapeType.msoFormControl AndAlso shp.FormControlType = Excel.XlFormControl.xlCheckBox Then
+                If GLB.xlApp.Intersect(shp.TopLeftCell, r) Is Nothing Then
                 Else
-                    obj.Delete()
+                    shp.Delete()
                 End If
             End If
         Next
@@ -954,7 +953,7 @@ Module usal
     End Sub
 
     Sub del_radio_act()
-        Dim r As Excel.Range, sh As Excel.Worksheet, obj As Excel.Shape
+        Dim r As Excel.Range, sh As Excel.Worksheet, shp As Excel.Shape
 
         On Error Resume Next
 
@@ -964,11 +963,11 @@ Module usal
 
         If Comm.MSGTT("危险操作，确定删除？", MsgBoxStyle.OkCancel, "注意!") = MsgBoxResult.Cancel Then Exit Sub
 
-        For Each obj In sh.Shapes
-            If obj.Type = MsoShapeType.msoFormControl AndAlso obj.FormControlType = Excel.XlFormControl.xlOptionButton Then
-                If GLB.xlApp.Intersect(obj.TopLeftCell, r) Is Nothing Then
+        For Each shp In sh.Shapes
+            If shp.Type = MsoShapeType.msoFormControl AndAlso shp.FormControlType = Excel.XlFormControl.xlOptionButton Then
+                If GLB.xlApp.Intersect(shp.TopLeftCell, r) Is Nothing Then
                 Else
-                    obj.Delete()
+                    shp.Delete()
                 End If
             End If
         Next
@@ -1083,7 +1082,7 @@ L1:
     ''' sheet.
     ''' </summary>
     Sub btn_ws_list()
-        Dim wb As Excel.Workbook, ws1 As Excel.Worksheet, r1 As Excel.Worksheet, rc As Excel.Range, r_tmp As Excel.Range, icou As Integer
+        Dim wb As Excel.Workbook, ws1 As Excel.Worksheet, ws As Excel.Worksheet, rc As Excel.Range, r_tmp As Excel.Range, icou As Integer
 
         On Error Resume Next
 
@@ -1095,14 +1094,14 @@ L1:
         ws1 = GLB.xlApp.ActiveSheet
         icou = 0
         Backup_Sheet.Backup_File(Nothing)
-        For Each r1 In wb.Worksheets
+        For Each ws In wb.Worksheets
             r_tmp = rc.Offset(icou, 0)
             ' Text format keeps names such as 1 or 3-4 from being read as numbers or dates.
             r_tmp.NumberFormat = "@" '全为字符
-            r_tmp.Value = r1.Name
+            r_tmp.Value = ws.Name
             ' An empty Address keeps the link inside this workbook; quoting the name lets names
             ' with spaces form a valid reference.
-            ws1.Hyperlinks.Add(Anchor:=r_tmp, Address:="", SubAddress:="'" & r1.Name & "'!A1", TextToDisplay:=r1.Name)
+            ws1.Hyperlinks.Add(Anchor:=r_tmp, Address:="", SubAddress:="'" & ws.Name & "'!A1", TextToDisplay:=ws.Name)
 
             icou = icou + 1
 
@@ -1120,7 +1119,7 @@ L1:
     Sub wk_split_act()  '以表拆分
         Dim r As Excel.Range, rWX As Excel.Workbook, ws As Excel.Worksheet
 
-        Dim sv As String, obj As MyMsgBox, strsave$
+        Dim sv As String, dlg As MyMsgBox, strsave$
 
         On Error Resume Next
 
@@ -1129,10 +1128,10 @@ L1:
         If IsNothing(r) Then Exit Sub
 
         strsave = ""
-        obj = New MyMsgBox
-        If obj.ShowDlg("保存路径", "请点击选择保存路径(共两种): 桌面、当前路径", "桌面", "当前路径", "") = System.Windows.Forms.DialogResult.OK Then
+        dlg = New MyMsgBox
+        If dlg.ShowDlg("保存路径", "请点击选择保存路径(共两种): 桌面、当前路径", "桌面", "当前路径", "") = System.Windows.Forms.DialogResult.OK Then
             ' m_Select 1 is the desktop, 2 the workbook's folder, 3 cancels.
-            Select Case obj.m_Select
+            Select Case dlg.m_Select
                 Case 1
                     strsave = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
                 Case 2
@@ -1182,7 +1181,7 @@ L1:
     Sub wk_saveAs_act() '保存为
         Dim r As Excel.Range, rWX As Excel.Workbook, ws As Excel.Worksheet, wZZ As Excel.Workbook
 
-        Dim sv As String, obj As MyMsgBox, strsave$
+        Dim sv As String, dlg As MyMsgBox, strsave$
 
         On Error Resume Next
 
@@ -1191,9 +1190,9 @@ L1:
         If IsNothing(r) Then Exit Sub
 
         strsave = ""
-        obj = New MyMsgBox
-        If obj.ShowDlg("保存路径", "请点击选择保存路径(共两种): 桌面、当前路径", "桌面", "当前路径", "") = System.Windows.Forms.DialogResult.OK Then
-            Select Case obj.m_Select
+        dlg = New MyMsgBox
+        If dlg.ShowDlg("保存路径", "请点击选择保存路径(共两种): 桌面、当前路径", "桌面", "当前路径", "") = System.Windows.Forms.DialogResult.OK Then
+            Select Case dlg.m_Select
                 Case 1
                     strsave = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
                 Case 2
