@@ -41,20 +41,20 @@ Public Class AdTextDeal_Form
             Comm.MSGTT("请选择有数据的区域", MsgBoxStyle.OkOnly, "表格助手")
             Exit Sub
         End If
-        Dim num As Integer = 0
+        Dim n_mode As Integer = 0
 
-        ' If no option were checked, num would stay 0 (upper case). The designer checks
+        ' If no option were checked, n_mode would stay 0 (upper case). The designer checks
         ' RadioButton3 by default.
         If RadioButton3.Checked Then
-            num = 0
+            n_mode = 0
         ElseIf RadioButton4.Checked Then
-            num = 1
+            n_mode = 1
         ElseIf RadioButton1.Checked Then
-            num = 2
+            n_mode = 2
         ElseIf RadioButton2.Checked Then
-            num = 3
+            n_mode = 3
         ElseIf RadioButton5.Checked Then
-            num = 4
+            n_mode = 4
         End If
         Dim v_tmp(,) As Object = Nothing
 
@@ -77,17 +77,17 @@ Public Class AdTextDeal_Form
                 ' numbers, is handled in its string form.
                 Dim v As String = v_tmp(i, j)
                 If v Is Nothing Then Continue For
-                If num = 0 Then
+                If n_mode = 0 Then
                     v = v.ToUpper
-                ElseIf num = 1 Then
+                ElseIf n_mode = 1 Then
                     v = v.ToLower
-                ElseIf num = 2 Then
+                ElseIf n_mode = 2 Then
                     ' Excel's PROPER capitalizes the first letter of each word and lowers the
                     ' rest.
                     v = GLB.xlApp.WorksheetFunction.Proper(v)
-                ElseIf num = 3 Then
+                ElseIf n_mode = 3 Then
                     v = JuUpper(v)
-                ElseIf num = 4 Then
+                ElseIf n_mode = 4 Then
                     v = ReverseLetter(v)
                 End If
 
@@ -105,12 +105,11 @@ Public Class AdTextDeal_Form
         On Error Resume Next
         If v.Length = 0 Then Return v
         Dim c As Char, Asc_ As Integer
-        Dim list As New List(Of Char)
-        list = v.ToList
+        Dim list As List(Of Char) = v.ToList
 
         Dim Str_Out As String = ""
         ' The flag starts True so that the first letter of the text is capitalized.
-        Dim flag As Boolean = True
+        Dim bNewSentence As Boolean = True
         For i As Long = 0 To list.Count - 1
             c = list(i)
             Asc_ = Asc(c)
@@ -120,18 +119,18 @@ Public Class AdTextDeal_Form
             ' set nor clear the flag. Any other character clears it, so "hi. 1ab" becomes "Hi.
             ' 1ab".
             If c = "," Or c = "." Or c = "，" Or c = "。" Then
-                flag = True
+                bNewSentence = True
             ElseIf c = " " Then
             Else
 
                 ' Only ASCII a-z is raised. Other letters are copied unchanged but still end the
                 ' sentence start.
                 If Asc_ >= 97 And Asc_ <= 122 Then
-                    If flag = True Then
+                    If bNewSentence = True Then
                         c = Char.ToUpper(c)
                     End If
                 End If
-                flag = False
+                bNewSentence = False
             End If
             Str_Out = Str_Out & c
         Next
@@ -141,8 +140,7 @@ Public Class AdTextDeal_Form
         On Error Resume Next
         If v.Length = 0 Then Return v
         Dim c As Char, Asc_ As Integer
-        Dim list As New List(Of Char)
-        list = v.ToList
+        Dim list As List(Of Char) = v.ToList
 
         Dim Str_Out As String = ""
         For i As Long = 0 To list.Count - 1
@@ -177,16 +175,16 @@ Public Class AdTextDeal_Form
             Exit Sub
         End If
 
-        Dim num As Integer = 0
+        Dim n_mode As Integer = 0
 
         If RadioButton12.Checked Then
-            num = 0
+            n_mode = 0
         ElseIf RadioButton11.Checked Then
-            num = 1
+            n_mode = 1
         ElseIf RadioButton17.Checked Then
-            num = 2
+            n_mode = 2
         ElseIf RadioButton16.Checked Then
-            num = 3
+            n_mode = 3
         End If
 
         Dim v_tmp(,) As Object = Nothing
@@ -203,16 +201,16 @@ Public Class AdTextDeal_Form
             For i = 1 To n_row
                 Dim v As String = v_tmp(i, j)
                 If v Is Nothing Then Continue For
-                If num = 0 Then
+                If n_mode = 0 Then
                     v = v.TrimStart
-                ElseIf num = 1 Then
+                ElseIf n_mode = 1 Then
                     v = v.TrimEnd
-                ElseIf num = 2 Then
+                ElseIf n_mode = 2 Then
                     ' String.Trim, TrimStart and TrimEnd with no arguments remove all white-space
                     ' characters, including tabs and line breaks. Option 3 below removes only
                     ' U+0020 spaces.
                     v = v.Trim
-                ElseIf num = 3 Then
+                ElseIf n_mode = 3 Then
                     v = v.Replace(" ", "")
 
                 End If
@@ -239,20 +237,20 @@ Public Class AdTextDeal_Form
             Comm.MSGTT("请选择有数据的区域", MsgBoxStyle.OkOnly, "表格助手")
             Exit Sub
         End If
-        Dim num As Integer = 0
+        Dim n_mode As Integer = 0
 
-        Dim num2 As Integer = TextBox_Num1.GetNum
+        Dim n_pos As Integer = TextBox_Num1.GetNum
         Dim v_insert As String = TextBox1.Text
         If v_insert.Length = 0 Then
             Comm.MSGTT("插入文本不能为空", MsgBoxStyle.OkOnly, "表格助手")
             Exit Sub
         End If
         If RadioButton8.Checked Then
-            num = 0
+            n_mode = 0
         ElseIf RadioButton10.Checked Then
-            num = 1
+            n_mode = 1
         ElseIf RadioButton6.Checked Then
-            num = 2
+            n_mode = 2
 
         End If
         Dim v_tmp(,) As Object = Nothing
@@ -269,22 +267,22 @@ Public Class AdTextDeal_Form
             For i = 1 To n_row
                 Dim v As String = v_tmp(i, j)
                 If v Is Nothing Then Continue For
-                If num = 0 Then
+                If n_mode = 0 Then
                     v = v_insert & v
-                ElseIf num = 1 Then
+                ElseIf n_mode = 1 Then
                     v += v_insert
 
-                ElseIf num = 2 Then
+                ElseIf n_mode = 2 Then
                     ' Valid 1-based positions run from 1 to length + 1, where length + 1 means
                     ' append. Example: "abc", position 2 gives "a" & text & "bc". Positions past
                     ' length + 1 leave the cell unchanged.
-                    If v.Length + 1 >= num2 Then
-                        If num2 = 1 Then
+                    If v.Length + 1 >= n_pos Then
+                        If n_pos = 1 Then
                             v = v_insert & v
-                        ElseIf num2 = v.Length + 1 Then
+                        ElseIf n_pos = v.Length + 1 Then
                             v += v_insert
                         Else
-                            v = v.Substring(0, num2 - 1) & v_insert & v.Substring(num2 - 1)
+                            v = v.Substring(0, n_pos - 1) & v_insert & v.Substring(n_pos - 1)
 
                         End If
                     End If
@@ -312,18 +310,18 @@ Public Class AdTextDeal_Form
             Comm.MSGTT("请选择有数据的区域", MsgBoxStyle.OkOnly, "表格助手")
             Exit Sub
         End If
-        Dim num As Integer = 0
-        Dim num3 As Integer = 0
+        Dim n_mode As Integer = 0
+        Dim n_len As Integer = 0
 
-        Dim num5 As Integer = TextBox_Num2.GetNum
-        Dim num4 As Integer = TextBox_Num3.GetNum
+        Dim n_start As Integer = TextBox_Num2.GetNum
+        Dim n_cnt As Integer = TextBox_Num3.GetNum
         If RadioButton14.Checked Then
-            num = 0
+            n_mode = 0
         ElseIf RadioButton15.Checked Then
-            num = 1
+            n_mode = 1
 
         ElseIf RadioButton13.Checked Then
-            num = 2
+            n_mode = 2
         End If
 
         Dim v_tmp(,) As Object = Nothing
@@ -340,38 +338,38 @@ Public Class AdTextDeal_Form
             For i = 1 To n_row
                 Dim v As String = v_tmp(i, j)
                 If v Is Nothing Then Continue For
-                If num = 0 Then
+                If n_mode = 0 Then
                     ' A cell shorter than the count is left as is rather than emptied. Only an
                     ' exact length match clears it.
-                    If v.Length > num4 Then
-                        v = v.Substring(num4)
-                    ElseIf v.Length = num4 Then
+                    If v.Length > n_cnt Then
+                        v = v.Substring(n_cnt)
+                    ElseIf v.Length = n_cnt Then
                         v = ""
                     End If
-                ElseIf num = 1 Then
+                ElseIf n_mode = 1 Then
                     ' Same rule from the end. For example, "abcdef" with count 2 gives "abcd".
-                    If v.Length > num4 Then
-                        v = v.Substring(0, v.Length - num4)
-                    ElseIf v.Length = num4 Then
+                    If v.Length > n_cnt Then
+                        v = v.Substring(0, v.Length - n_cnt)
+                    ElseIf v.Length = n_cnt Then
                         v = ""
                     End If
 
-                ElseIf num = 2 Then
+                ElseIf n_mode = 2 Then
 
-                    If num5 <= v.Length Then
+                    If n_start <= v.Length Then
 
                         ' Clamp the count to the characters left from the start position. Example:
                         ' "abcdef", start 3, count 10 gives 6-3+1 = 4, so "ab" remains. A start
                         ' beyond the length leaves the cell unchanged.
-                        If num4 > v.Length - num5 + 1 Then
-                            num3 = v.Length - num5 + 1
+                        If n_cnt > v.Length - n_start + 1 Then
+                            n_len = v.Length - n_start + 1
 
                         Else
 
-                            num3 = num4
+                            n_len = n_cnt
                         End If
-                        ' The start is 1-based, so num5 - 1 characters are kept before the cut.
-                        v = v.Substring(0, num5 - 1) & v.Substring(num5 + num3 - 1)
+                        ' The start is 1-based, so n_start - 1 characters are kept before the cut.
+                        v = v.Substring(0, n_start - 1) & v.Substring(n_start + n_len - 1)
 
                     End If
                 End If

@@ -18,8 +18,8 @@ Public Class AreaMultiCopy_Form
         If rg Is Nothing Then Call Comm.MSGTT("请选择有数据的区域", MsgBoxStyle.OkOnly, "表格工具箱") : Exit Sub
         Dim tg As Excel.Range = Textbox_rng2.GetRange
         If tg Is Nothing Then Call Comm.MSGTT("请选择存放位置", MsgBoxStyle.OkOnly, "表格工具箱") : Exit Sub
-        Dim num As Long = TextBox_Num1.GetNum
-        If num = 0 Then Call Comm.MSGTT("复制次数必须大于0", MsgBoxStyle.OkOnly, "表格工具箱") : Exit Sub
+        Dim n_copy As Long = TextBox_Num1.GetNum
+        If n_copy = 0 Then Call Comm.MSGTT("复制次数必须大于0", MsgBoxStyle.OkOnly, "表格工具箱") : Exit Sub
 
         Dim v_tmp(,) As Object = Nothing
         ExcelHelper.ReadRange(rg, v_tmp)
@@ -28,7 +28,7 @@ Public Class AreaMultiCopy_Form
 
         If Backup_Sheet.g_EnableUndo Then Backup_Sheet.Backup_File(GLB.xlApp.ActiveWorkbook)
         ' 从存放位置起，一份接一份地向下(或向右)写入
-        For k = 0 To num - 1
+        For k = 0 To n_copy - 1
             If RadioButton2.Checked Then
                 ExcelHelper.WriteRange(tg.Cells(1, 1).Offset(0, k * n_col), v_tmp, n_row, n_col)
             Else

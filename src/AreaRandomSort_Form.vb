@@ -122,7 +122,7 @@ Public Class AreaRandomSort_Form
         Call Comm.MSGTT("已完成随机排序", MsgBoxStyle.OkOnly, "表格工具箱")
     End Sub
 
-    Private Sub AreaFillBlank_Form_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub AreaRandomSort_Form_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Textbox_rng1.Init(GLB.xlApp.Selection)
         Me.PictureBox1.Image = My.Resources.p3_all
     End Sub

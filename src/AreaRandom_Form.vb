@@ -30,7 +30,7 @@ Public Class AreaRandom_Form
             Comm.MSGTT("还未选择存放位置", MsgBoxStyle.OkOnly, "表格助手")
             Exit Sub
         End If
-        Dim num As Integer = TextBox_Num1.GetNum
+        Dim n_pick As Integer = TextBox_Num1.GetNum
 
         Dim v_tmp(,) As Object = Nothing
         ExcelHelper.ReadRange(rg, v_tmp)
@@ -40,22 +40,22 @@ Public Class AreaRandom_Form
                 If v_tmp(i, j) IsNot Nothing Then lst.Add(v_tmp(i, j))
             Next
         Next
-        If num > lst.Count Then
+        If n_pick > lst.Count Then
             Comm.MSGTT("提取个数不能超过区域内数据的个数：" & lst.Count, MsgBoxStyle.OkOnly, "表格助手")
             Exit Sub
         End If
 
         ' 每次从剩下的数据中随机取一个，换到前面，所以同一单元格不会被取两次
         Dim r0 As New Random()
-        Dim re(num - 1, 0) As Object
-        For k As Integer = 0 To num - 1
+        Dim re(n_pick - 1, 0) As Object
+        For k As Integer = 0 To n_pick - 1
             Dim p As Integer = r0.Next(k, lst.Count)
             re(k, 0) = lst(p)
             lst(p) = lst(k)
         Next
 
         If Backup_Sheet.g_EnableUndo Then Backup_Sheet.Backup_File(GLB.xlApp.ActiveWorkbook)
-        ExcelHelper.WriteRange(rgTo, re, num, 1)
+        ExcelHelper.WriteRange(rgTo, re, n_pick, 1)
         If Backup_Sheet.g_EnableUndo Then Backup_Sheet.Backup_DoOK("随机提取")
     End Sub
 

@@ -78,10 +78,9 @@ Public Class SameDel_Form
             Next
         Next
 
-        Dim sList As New List(Of String)
+        Dim sList As List(Of String) = dic.Keys.ToList
         Dim lList As New List(Of String)
         Dim dList As New List(Of String)
-        sList = dic.Keys.ToList
 
         For Each kv As KeyValuePair(Of String, Integer) In dic
             If kv.Value > 1 Then    '只允许出现一次
@@ -152,10 +151,9 @@ Public Class SameDel_Form
             Next
         Next
 
-        Dim sList As New List(Of String)
+        Dim sList As List(Of String) = dic.Keys.ToList
         Dim lList As New List(Of String)
         Dim dList As New List(Of String)
-        sList = dic.Keys.ToList
 
         For Each kv As KeyValuePair(Of String, Integer) In dic
             If kv.Value > 1 Then    '只允许出现一次
@@ -378,10 +376,9 @@ Public Class SameDel_Form
             End If
         Next
 
-        Dim sList As New List(Of String)
+        Dim sList As List(Of String) = dic.Keys.ToList
         Dim lList As New List(Of String)
         Dim dList As New List(Of String)
-        sList = dic.Keys.ToList
 
         For Each kv As KeyValuePair(Of String, Integer) In dic
             If kv.Value > 1 Then    '只允许出现一次

@@ -112,11 +112,8 @@ Public Class SameOrDifferent_Form
             Me.InitDic_ByRange_Cell(r2, dic2)
         End If
 
-        Dim lst1 As New List(Of String)
-        Dim lst2 As New List(Of String)
-
-        lst1 = dic1.Keys.ToList()
-        lst2 = dic2.Keys.ToList()
+        Dim lst1 As List(Of String) = dic1.Keys.ToList()
+        Dim lst2 As List(Of String) = dic2.Keys.ToList()
 
         Dim key As String
         Dim addr As String
@@ -171,11 +168,8 @@ Public Class SameOrDifferent_Form
         Dim dic2 As New Dictionary(Of String, String)
         Call InitDic_ByRange_Row(r2, dic2)
 
-        Dim lst1 As New List(Of String)
-        Dim lst2 As New List(Of String)
-
-        lst1 = dic1.Keys.ToList()
-        lst2 = dic2.Keys.ToList()
+        Dim lst1 As List(Of String) = dic1.Keys.ToList()
+        Dim lst2 As List(Of String) = dic2.Keys.ToList()
 
         Dim key As String
         Dim addr As String
@@ -314,20 +308,20 @@ Public Class SameOrDifferent_Form
             Exit Sub
         End If
         Dim i As Integer
-        Dim fmla As Range = Nothing
+        Dim rngSel As Range = Nothing
         ' All addresses are joined with Union so that a single Select covers every cell; Range
         ' takes no more than 255 characters of reference text, so each address goes alone.
         For i = 0 To LstAddr.Count - 1
             For Each a As String In LstAddr(i).Split(","c)
-                If fmla Is Nothing Then
-                    fmla = rng.Worksheet.Range(a)
+                If rngSel Is Nothing Then
+                    rngSel = rng.Worksheet.Range(a)
                 Else
-                    fmla = xlApp.Union(fmla, rng.Worksheet.Range(a))
+                    rngSel = xlApp.Union(rngSel, rng.Worksheet.Range(a))
                 End If
             Next
         Next
 
-        fmla.Select()
+        rngSel.Select()
 
     End Sub
 
