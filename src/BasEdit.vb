@@ -53,8 +53,8 @@ L0:     Call Comm.PR(Err.Description)
 
     Public Sub RefreshClass()
         Me.Cmb_Class.Items.Clear()
-        For Each _oo As KeyValuePair(Of String, ModClassItem) In g_ClassDic
-            Me.Cmb_Class.Items.Add(_oo.Value.className)
+        For Each kv As KeyValuePair(Of String, ModClassItem) In g_ClassDic
+            Me.Cmb_Class.Items.Add(kv.Value.className)
         Next
     End Sub
 
@@ -240,15 +240,15 @@ L0:     Call Comm.MSGTT("设置GIF图片出现错误(错误号:" & Err.Number & 
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         On Error Resume Next
-        Dim xlsPath As String = GLB.AppPath
+        Dim strDir As String = GLB.AppPath
         ' A trailing backslash is dropped so the joined path has one separator. For example,
         ' "C:\App\" becomes "C:\App\Favorite\GIF制作工具\".
-        If xlsPath.Substring(xlsPath.Length - 1, 1) = "\" Then
-            xlsPath = xlsPath.Substring(0, xlsPath.Length - 1)
+        If strDir.Substring(strDir.Length - 1, 1) = "\" Then
+            strDir = strDir.Substring(0, strDir.Length - 1)
         End If
-        xlsPath = xlsPath & "\Favorite\GIF制作工具\"
-        If IO.Directory.Exists(xlsPath) Then
-            System.Diagnostics.Process.Start("Explorer.exe", xlsPath)
+        strDir = strDir & "\Favorite\GIF制作工具\"
+        If IO.Directory.Exists(strDir) Then
+            System.Diagnostics.Process.Start("Explorer.exe", strDir)
         End If
     End Sub
 

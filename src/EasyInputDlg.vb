@@ -182,23 +182,23 @@ Public Class EasyInputDlg
         m_CurRange = target.Cells(1, 1)
         m_CurRange.Select()
         If m_bFollow Then
-            Dim m_Wnd As Excel.Window = xlApp.ActiveWindow
-            Dim m_Pane As Excel.Pane = m_Wnd.ActivePane
-            If m_Wnd.Panes.Count = 1 Then
-            ElseIf m_Wnd.Panes.Count > 1 Then
+            Dim wnd As Excel.Window = xlApp.ActiveWindow
+            Dim pane As Excel.Pane = wnd.ActivePane
+            If wnd.Panes.Count = 1 Then
+            ElseIf wnd.Panes.Count > 1 Then
                 ' With frozen panes, screen coordinates must come from the pane that shows the
                 ' cell. Otherwise the active pane is used.
-                If m_Wnd.FreezePanes Then
-                    For j As Integer = 1 To m_Wnd.Panes.Count
-                        If xlApp.Intersect(m_Wnd.Panes(j).VisibleRange, m_CurRange) IsNot Nothing Then
-                            m_Pane = m_Wnd.Panes(j)
+                If wnd.FreezePanes Then
+                    For j As Integer = 1 To wnd.Panes.Count
+                        If xlApp.Intersect(wnd.Panes(j).VisibleRange, m_CurRange) IsNot Nothing Then
+                            pane = wnd.Panes(j)
                             Exit For
                         End If
                     Next
                 End If
             End If
             ' Cell Left and Top are in points, so the pane converts them to screen pixels.
-            Me.Location = New Point(m_Pane.PointsToScreenPixelsX(target.Left), m_Pane.PointsToScreenPixelsY(target.Top))
+            Me.Location = New Point(pane.PointsToScreenPixelsX(target.Left), pane.PointsToScreenPixelsY(target.Top))
         End If
         Me.Activate()
         Me.TopMost = True

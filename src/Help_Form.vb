@@ -129,7 +129,6 @@ Public Class Help_Form
         Dim ts As TimeSpan = Nothing
         Dim cnt As Integer = 0
         For Each t2 In tmlst
-            t2 = Convert.ToDateTime(t2)
             ts = t - t2
             ' An entry posted exactly 24 hours ago still counts toward the limit.
             If ts.TotalHours <= 24 Then cnt += 1
@@ -240,7 +239,7 @@ Public Class Help_Form
         Dim st As New ServiceReferenceTopic.TopicSoapClient
         Dim cnt As Integer = 0
         For cnt = 0 To tmlst.Count - 1
-            dt = Convert.ToDateTime(tmlst(cnt))
+            dt = tmlst(cnt)
             ' A timestamp with no id at the same index gets no row.
             If cnt > idlst.Count - 1 Then
             Else

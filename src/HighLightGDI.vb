@@ -65,14 +65,14 @@ Module HighLightGDI
         End If
 
         ' First area in the selection
-        Dim xlRangeSelOneCell As Excel.Range
+        Dim xlRangeSelArea As Excel.Range
         ' With a single area this is the whole selection, so the bands span every selected row and
         ' column.
-        xlRangeSelOneCell = xlRangeSel.Areas(1)
-        rangeLeft = xlRangeSelOneCell.Left
-        rangeTop = xlRangeSelOneCell.Top
-        rangeWidth = xlRangeSelOneCell.Width
-        rangeHeight = xlRangeSelOneCell.Height
+        xlRangeSelArea = xlRangeSel.Areas(1)
+        rangeLeft = xlRangeSelArea.Left
+        rangeTop = xlRangeSelArea.Top
+        rangeWidth = xlRangeSelArea.Width
+        rangeHeight = xlRangeSelArea.Height
 
         hWndMain = GLB.xlApp.Hwnd
         ' The grid is the first EXCEL7 child of XLDESK under the main Excel window. Drawing uses
@@ -94,7 +94,7 @@ Module HighLightGDI
         ElseIf xlWindow.Panes.Count > 1 Then
             If xlWindow.FreezePanes Then
                 For i = 1 To xlWindow.Panes.Count
-                    If (GLB.xlApp.Intersect(xlWindow.Panes(i).VisibleRange, xlRangeSelOneCell)) IsNot Nothing Then
+                    If (GLB.xlApp.Intersect(xlWindow.Panes(i).VisibleRange, xlRangeSelArea)) IsNot Nothing Then
                         xlPane = xlWindow.Panes(i)
                         Exit For
                     End If

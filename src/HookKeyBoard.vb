@@ -13,13 +13,13 @@ Module HookKeyBoard
     ''' that owns Excel's main window.
     ''' </summary>
     Function SetHook_KeyBoard()
-        Dim pid As Integer
+        Dim hwnd As Integer
         Dim tid As Integer = 0
         Dim m As Integer
         If (hHookProc_KeyBoard <> 0) Then Return False
-        pid = xlApp.Hwnd
+        hwnd = xlApp.Hwnd
 
-        tid = API.GetWindowThreadProcessId(pid, tid)
+        tid = API.GetWindowThreadProcessId(hwnd, tid)
         If (hHookProc_KeyBoard = 0) Then
             hHookProc_KeyBoard = HookScroll.SetWindowsHookEx(HookScroll.HookType.WH_KEYBOARD, delegateProc_KeyBoard, 0, tid)
 

@@ -23,9 +23,6 @@ Module Load
     End Function
 
     Public Function GetResXmlString() As String
-        Dim strText As String = ""
-
-        strText = My.Resources.customUI
-        Return strText
+        Return My.Resources.customUI
     End Function
 End Module

@@ -81,11 +81,11 @@ Module PointerTool
       ' Chart sheets and other non-worksheets get no arrows.
       If TypeName(sh) <> "Worksheet" Then Exit Sub
   
-      Dim oOldName As String
+      Dim oPtrName As String
       Dim oCe As Range
   
       ' The name is "VelnoMexPointerAc", then a 14-digit timestamp, then "01" or "02".
-      oOldName = PointerPrefixActive & Format(Now, "yyyymmddhhmmss")
+      oPtrName = PointerPrefixActive & Format(Now, "yyyymmddhhmmss")
       ' Positions are taken from the active cell.
       oCe = xlApp.ActiveCell
       ' This is the horizontal arrow, from the left edge of column A to the cell's left edge at
@@ -103,7 +103,7 @@ Module PointerTool
           .Line.ForeColor.RGB = PointerTool.ARROWCOLOR
           .Line.Transparency = PointerTool.ARROWTRANSPARENCY
           ' The suffix keeps the pair's names distinct, because both share one timestamp.
-          .Name = oOldName & "01"
+          .Name = oPtrName & "01"
       End With
   
       ' This is the vertical arrow, from the top of row 1 to the cell's top edge at mid-width.
@@ -120,7 +120,7 @@ Module PointerTool
           .Line.Weight = PointerTool.ARROWWEIGHT
           .Line.ForeColor.RGB = PointerTool.ARROWCOLOR
           .Line.Transparency = PointerTool.ARROWTRANSPARENCY
-          .Name = oOldName & "02"
+          .Name = oPtrName & "02"
       End With
   
   End Sub

@@ -16,16 +16,16 @@ Imports System.Runtime.InteropServices
         ' the variables keep whatever they held before.
         On Error Resume Next
 
-        Dim [mybase] As String = System.AppDomain.CurrentDomain.BaseDirectory
-        Call PR("IN read xml... " & [mybase])
+        Dim strBaseDir As String = System.AppDomain.CurrentDomain.BaseDirectory
+        Call PR("IN read xml... " & strBaseDir)
         ' The built-in layout supplies the whole ribbon. The two config files only fill the macro
         ' and favourites slots.
         Dim v As String = Load.GetResXmlString()
         Dim vFin As String, vFav As String
         ' Fin.dat holds the user's macro list and FinFav.dat the favourites. Both are read from
         ' the Config folder under the AppDomain base directory.
-        vFin = Load.GetXmlString([mybase] & "\\Config\\Fin.dat")
-        vFav = Load.GetXmlString([mybase] & "\\Config\\FinFav.dat")
+        vFin = Load.GetXmlString(strBaseDir & "\\Config\\Fin.dat")
+        vFav = Load.GetXmlString(strBaseDir & "\\Config\\FinFav.dat")
         ' The placeholder is matched as exact text, quotes and spacing included, and every
         ' occurrence is replaced. If the layout writes it any other way, the user's macro list is
         ' not spliced in.
