@@ -247,9 +247,9 @@ Public Class RibbonBar
                     If parent.Name.LocalName = "splitButton" Then
                         AddMenuItems(MenuSource(e), items)
                     Else
-                        Dim sub1 As New ToolStripMenuItem(LabelOf(e))
-                        AddMenuItems(MenuSource(e), sub1.DropDownItems)
-                        items.Add(sub1)
+                        Dim subMenu As New ToolStripMenuItem(LabelOf(e))
+                        AddMenuItems(MenuSource(e), subMenu.DropDownItems)
+                        items.Add(subMenu)
                     End If
                 Case "menuSeparator", "separator"
                     items.Add(New ToolStripSeparator())

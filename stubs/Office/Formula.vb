@@ -150,8 +150,7 @@ Namespace Microsoft.Office.Interop.Excel
             End If
             If ch = "#"c Then
                 For Each e In {ErrorValue.DIV0, ErrorValue.NA, ErrorValue.NAME, ErrorValue.NUL, ErrorValue.NUM, ErrorValue.REF, ErrorValue.VALUE}
-                    Dim t = New ErrorValue(e).ToString()
-                    If Eat(t) Then Throw New FormulaError(e)
+                    If Eat(New ErrorValue(e).ToString()) Then Throw New FormulaError(e)
                 Next
             End If
             ' A name: a function, TRUE/FALSE, a reference (optionally on another sheet).

@@ -566,8 +566,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Sheet.Application.CutCopyMode = XlCutCopyMode.xlCopy
                 Return True
             End If
-            Dim dest = CType(Destination, Range)
-            CopyTo(dest, False)
+            CopyTo(CType(Destination, Range), False)
             Return True
         End Function
 

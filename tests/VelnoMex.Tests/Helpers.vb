@@ -65,9 +65,9 @@ Public Module Ui
                                    shown.Add(DialogText(f))
                                    Dim want = If(queue.Count > 0, queue.Dequeue(), Nothing)
                                    ' Mono's message boxes label their buttons OK, Cancel, Yes, No.
-                                   Dim alias1 As String = Nothing
-                                   If want IsNot Nothing Then MonoLabels.TryGetValue(want, alias1)
-                                   Dim b = AllControls(f).OfType(Of Forms.Button)().FirstOrDefault(Function(x) want IsNot Nothing AndAlso (x.Text.Replace("&", "") = want OrElse (alias1 IsNot Nothing AndAlso x.Text.Replace("&", "") = alias1)))
+                                   Dim monoLabel As String = Nothing
+                                   If want IsNot Nothing Then MonoLabels.TryGetValue(want, monoLabel)
+                                   Dim b = AllControls(f).OfType(Of Forms.Button)().FirstOrDefault(Function(x) want IsNot Nothing AndAlso (x.Text.Replace("&", "") = want OrElse (monoLabel IsNot Nothing AndAlso x.Text.Replace("&", "") = monoLabel)))
                                    If b IsNot Nothing Then b.PerformClick() Else f.Close()
                                Next
                            End Sub

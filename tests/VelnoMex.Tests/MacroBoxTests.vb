@@ -238,15 +238,15 @@ Public Class MacroBoxTests
         Assert.Equal(h.App.ActiveWorkbook.Name & "!VelnoMex_ShowFrm", h.App.LastRun)
         Assert.Equal({"Fm"}, Comps(proj))
         Assert.Equal({"Hello", "Fm"}, File.ReadAllLines(P("Tools", "Udc", "Udc.bin")).Reverse().Take(2).Reverse())
-        Dim no As Boolean = True
-        Assert.Empty(Ui.Answering(Sub() no = ModUtility.Ribbon_ExecMod("问好")))
-        Assert.True(no)
-        Assert.Contains("没有找到: Nope", Msg(Sub() no = ModUtility.Ribbon_ExecMod("Nope")))
-        Assert.Contains("执行失败", Msg(Sub() no = no Or ModUtility.Ribbon_ExecMod("Bad")))
+        Dim ran As Boolean = True
+        Assert.Empty(Ui.Answering(Sub() ran = ModUtility.Ribbon_ExecMod("问好")))
+        Assert.True(ran)
+        Assert.Contains("没有找到: Nope", Msg(Sub() ran = ModUtility.Ribbon_ExecMod("Nope")))
+        Assert.Contains("执行失败", Msg(Sub() ran = ran Or ModUtility.Ribbon_ExecMod("Bad")))
         Assert.Equal({"Fm"}, Comps(proj))
         h.App.ActiveWorkbook.Close(SaveChanges:=False)
-        Assert.Contains("请先打开一个工作簿", Msg(Sub() no = no Or ModUtility.Ribbon_ExecMod("Hello")))
-        Assert.False(no)
+        Assert.Contains("请先打开一个工作簿", Msg(Sub() ran = ran Or ModUtility.Ribbon_ExecMod("Hello")))
+        Assert.False(ran)
     End Sub
 
     Private Shared Sub InSettings(box As MacroBox, work As Action(Of WorkSpaceSetting))
